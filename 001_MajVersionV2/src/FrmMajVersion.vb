@@ -1,0 +1,1357 @@
+Option Strict Off
+Option Explicit On
+Imports System.IO
+Imports System
+Imports System.text
+Imports Microsoft.VisualBasic
+Imports Microsoft.Win32
+
+Friend Class FrmMajVersion
+    Inherits System.Windows.Forms.Form
+
+    Private VersionFtp As Boolean
+    Private prmLogin As String
+    Private prmUrl As String
+    Private prmMP As String
+    Private prmSftp As Boolean
+    Private Reponse As Short
+    Private NameLstModule As String
+    Private DirTemp As String
+    Private DirApplic As String
+    Private DirMajVersion As String
+    Private DirSystem As String
+    Private LanceMajVersion As Boolean
+    Private MajFaite As Boolean
+    Private NbrSel As Short
+    Private LenSel As Integer
+    Private IniApplication As String
+    Private IniFolder As String
+    Private IniSrvFolder As String
+    Private ZipLocal As String
+    Private TestSrvFolder As String
+    Private TestVSrvFolder As String
+    Private DataIni As String
+    Private DataParag As String
+    Private DataPrm As String
+    Private DataPath As String
+    Private KeyNode1 As Integer
+    Private KeyNode2 As Integer
+    Private ClefReg As String
+    Private LectureEnCours As Boolean
+
+    ' Variables SFtp
+    Private host As String
+    Private portNumber As Integer
+    Private sshHostKeyFingerprint As String
+
+    ' Erreur
+    Private MsgErreur As String
+
+    Public PrmExec As String
+
+
+    Public Sub AddLog(ByRef NewNode As Boolean, ByRef Texte As String, Optional ByVal IsRouge As Boolean = False)
+        Dim i As Integer
+        Dim tbTexte() As String
+        tbTexte = Split(Texte, Constants.vbCr, , 0)
+        Try
+            For i = 0 To UBound(tbTexte)
+                If Len(Trim(tbTexte(i))) > 1 Then
+                    List1_AddItem(NewNode, Format(Now, "hh:mm:ss") & " - " & tbTexte(i), IsRouge)
+                    MessageLog(tbTexte(i))
+                    Stb.Items(2).Text = tbTexte(i)
+                End If
+            Next
+            Trv1.Visible = True
+        Catch ex As Exception
+            Dim Msgerr As String = "AddLog Erreur : " & ex.Message()
+            MessageLog(Msgerr)
+        End Try
+    End Sub
+
+
+    Private Function ChargeNoeux(NomNoeux As String) As Boolean
+        Try
+            Xml_Node2 = Xml_Node(NomNoeux)
+            If Xml_Node2.Name = NomNoeux Then
+                Return True
+            Else
+                Return False
+            End If
+        Catch ex As Exception
+            Dim ErrMsg As String = "ChargeNoeux" & ex.Message()
+            MessageLog(ErrMsg)
+            Return False
+        End Try
+    End Function
+
+
+    Public Sub ChargeParametre()
+        On Error GoTo GestionErr
+
+        prmUrl = LectureXmlAttribute(Xml_Node2, "prmUrlV2", "")
+        IniApplication = LectureXmlAttribute(Xml_Node2, "Texte")
+        IniFolder = LectureXmlAttribute(Xml_Node2, "Folder")
+        IniSrvFolder = LectureXmlAttribute(Xml_Node2, "SrvFolderV2", "")
+        ZipLocal = LectureXmlAttribute(Xml_Node2, "ZipLocal", "AUCUN")
+
+        prmSftp = (LectureXmlAttribute(Xml_Node2, "SFtp", "0") = "1")
+        CmdLocal.Visible = (ZipLocal <> "AUCUN")
+
+        host = LectureXmlAttribute(Xml_Node2, "host", "")
+        portNumber = Convert.ToInt32(LectureXmlAttribute(Xml_Node2, "port", "0"))
+        sshHostKeyFingerprint = LectureXmlAttribute(Xml_Node2, "sshHostKeyFingerprint", "")
+
+        prmLogin = LectureClef("Clf1", "ftpuser")
+        prmMP = LectureClef("Clf2", "PASSWORD_PLACEHOLDER")
+
+        Select Case PrmExec
+            Case "GESCOURS" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\GesCours\"
+            Case "GESBAGUE" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\GesBague\"
+            Case "FORMULE" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\Formule\"
+            Case "EVALUATION" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\Evaluation\"
+            Case "MILAN"
+                TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\Evaluation\"
+                DataIni = LectureXmlAttribute(Xml_Node2, "Data1", "")
+            Case "SENDMAIL" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\sendmail\"
+            Case "COMPTAV2" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\comptaV2\"
+            Case "MEMBRE" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\membre\"
+            Case "TOURNOIS" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\tournois\"
+            Case "EXPOPC"
+                TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\ExpoPC\"
+                CmdMAJ0.Width = 441
+                MessageLog("Lecture parametre dossier DATA ExpoPC")
+                DataPath = BaseDeRegistre.ReadRegistre(&H80000001, "Software\ExpoPC4.6", "DossierDocuments", "AUCUN")
+                If DataPath = "AUCUN" Then
+                    DataPath = BaseDeRegistre.ReadRegistre(&H80000001, "Software\ExpoPC4.5", "DossierDocuments", "AUCUN")
+                    If DataPath = "AUCUN" Then
+                        DataPath = BaseDeRegistre.ReadRegistre(&H80000001, "Software\ExpoPC4", "DossierDocuments", "AUCUN")
+                    End If
+                End If
+
+                MessageLog("DataPath=" & DataPath)
+                LblTitre2.Visible = True
+                LblDir2.Visible = True
+                Dim ErrMsg As String
+                If DirExists(DataPath) Then
+                    LblDir2.Text = DataPath
+                Else
+                    ErrMsg = "Dossier n existe pas DataPath"
+                    MessageLog(ErrMsg)
+                    LblDir2.Text = "Pour aller plus loin, Choisir un dossier ICI (double-click)"
+                    LblDir2.ForeColor = Color.Red
+                    DataPath = ""
+                    DataIni = "AUCUN"
+                    CmdSearch0.Enabled = False
+                    CmdSearch1.Enabled = False
+                End If
+            Case Else : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\" & PrmExec.ToLower
+        End Select
+
+        Dim nomKeyReg As String
+        nomKeyReg = LectureXmlAttribute(Xml_Node2, "RegPgmFile", "")
+        If nomKeyReg.Length = 0 Then
+            nomKeyReg = "ProgramFilesDir (x86)"
+        End If
+
+        DirApplic = BaseDeRegistre.ReadRegistre(&H80000002, "SOFTWARE\Microsoft\Windows\CurrentVersion", nomKeyReg, "C:\")
+        DirApplic = CheminAvecFin(DirApplic) & IniFolder & "\"
+
+        MessageLog("IniPara=" & PrmExec)
+        MessageLog("DirApplic=" & DirApplic)
+        MessageLog("DataPath=" & DataPath)
+        MessageLog("DirTemp=" & DirTemp)
+        MessageLog("IniFolder=" & IniFolder)
+        MessageLog("IniSrvFolder=" & IniSrvFolder)
+        LblDir0.Text = DirApplic
+        LblDir1.Text = DirTemp
+
+        If Not My.Computer.FileSystem.DirectoryExists(DirApplic) Then
+            Dim DirTmp As String
+            DirTmp = BaseDeRegistre.ReadRegistre(&H80000001, ClefReg, "Dossier_" & PrmExec, "AUCUN")
+            If Not My.Computer.FileSystem.DirectoryExists(DirTmp) Then
+                MsgBox("Dossier du programme n'existe pas" & vbCrLf & DirApplic)
+                LblDir0.Text = "Cliquez ici pour choisir le dossier du programme"
+                CmdSearch0.Visible = False
+            Else
+                DirApplic = DirTmp
+                LblDir0.Text = DirTmp
+            End If
+        End If
+
+        If PrmExec = "MILAN" Then
+            If DataIni <> "AUCUN" Then
+                DataParag = LectureXmlAttribute(Xml_Node2, "Data2", "")
+                DataPrm = LectureXmlAttribute(Xml_Node2, "Data3", "")
+                Nom2Ini = BaseDeRegistre.ReadRegistre(&H80000001, "Software\Elletia\Evaluation", "CheminIni", "AUCUN")
+                If Nom2Ini <> "AUCUN" Then
+                    Nom2Ini = CheminAvecFin(Nom2Ini) & DataIni
+                Else
+                    Nom2Ini = DirApplic & DataIni
+                End If
+
+                Ini2Para = DataParag
+                DataPath = ExtraireChemin(GetINIString(Nom2Ini, Ini2Para, DataPrm, "AUCUN"))
+                MessageLog("DataNomIni=" & Nom2Ini)
+                MessageLog("DataParag=" & DataParag)
+                MessageLog("DataPrm=" & DataPrm)
+                MessageLog("DataPath=" & DataPath)
+                LblTitre2.Visible = True
+                LblDir2.Visible = True
+                If DirExists(DataPath) Then
+                    LblDir2.Text = DataPath
+                Else
+                    LblDir2.Text = "Choisir un dossier ICI (double-click)"
+                    DataPath = ""
+                    DataIni = "AUCUN"
+                    CmdSearch0.Enabled = False
+                    CmdSearch1.Enabled = False
+                End If
+            End If
+        End If
+
+        Exit Sub
+
+GestionErr:
+        Reponse = GestionErr(Me.Name & ".ChargeParametre", "", True)
+        Select Case Reponse
+            Case 3
+                End
+            Case 4
+                Resume
+            Case 5
+                Resume Next
+        End Select
+
+    End Sub
+
+    Private Function CompareVersion(ByRef Ver1 As String, ByRef Ver2 As String) As Boolean
+        Try
+            Dim Version1() As String
+            Dim Version2() As String
+            Version1 = Split(Ver1, ".")
+            Version2 = Split(Ver2, ".")
+            If UBound(Version1) > 2 And UBound(Version2) > 2 Then
+                If Val(Version1(0)) > Val(Version2(0)) Then
+                    Return True
+                Else
+                    If Version1(0) = Version2(0) Then
+                        If Val(Version1(1)) > Val(Version2(1)) Then
+                            Return True
+                        Else
+                            If Version1(1) = Version2(1) Then
+                                If Val(Version1(2)) > Val(Version2(2)) Then
+                                    Return True
+                                Else
+                                    If Val(Version1(2)) = Val(Version2(2)) And Val(Version1(3)) > Val(Version2(3)) Then
+                                        Return True
+                                    End If
+                                End If
+                            End If
+                        End If
+                    End If
+                End If
+            Else
+                Return True
+            End If
+        Catch ex As Exception
+            MessageLog("Erreur CompareVersion Ver1=" & Ver1 & " Ver2=" & Ver2 & " Erreur N° " & ex.Message)
+            Return True
+        End Try
+    End Function
+
+    Private Function ConvertName(ByRef ValeurAConvertir As String) As String
+        Dim NewName As String = ""
+        Dim I As Short
+        ConvertName = ""
+        For I = 1 To Len(ValeurAConvertir)
+            If Mid$(ValeurAConvertir, I, 1) = " " Then
+                NewName = NewName & "_"
+            Else
+                NewName = NewName & Mid$(ValeurAConvertir, I, 1)
+            End If
+        Next I
+        ConvertName = NewName
+    End Function
+
+    Private Function CopieFtp(ByRef FileName As String, ByRef Fonction As String, ByRef IndexTest As Short, ByRef VerOriginal As String, ByRef NomFtp As String, ByRef PathFtp As String, ByRef CpyDirect As String) As Boolean
+        On Error Resume Next
+        Dim UrlFtp As String
+        Dim NomFichierFtp As String
+        CopieFtp = False
+
+        Dim NewNode As Boolean = True
+        Dim Texte As String
+
+        Texte = "CopieFtp : FileName=" & FileName & " Fonction=" & Fonction & " IndexTest=" & IndexTest
+        AddLog(NewNode, Texte, False)
+
+        NomFichierFtp = ConvertName(FileName) & ".zip"
+        If My.Computer.FileSystem.FileExists(DirTemp & NomFichierFtp) Then
+            Kill(DirTemp & NomFichierFtp)
+            If Err.Number = 0 Then
+                NewNode = False
+                Texte = "Suppression fichier " & DirTemp & NomFichierFtp
+                AddLog(NewNode, Texte, False)
+            End If
+        End If
+
+        On Error GoTo GestionErr
+
+        If IndexTest = 0 Then
+            If Fonction = "$DIRPGM" Or Fonction = "$SYSTEM" Or PathFtp = "majversionv2" Then
+                UrlFtp = prmUrl & NomFtp.ToLower
+            Else
+                UrlFtp = prmUrl & IniSrvFolder & NomFtp.ToLower
+            End If
+
+            NewNode = False
+            Texte = "Debut Copie FTP " & UrlFtp
+            AddLog(NewNode, Texte, False)
+            If Not SDownload(UrlFtp, DirTemp & NomFichierFtp, prmLogin, prmMP, prmSftp, host, portNumber, sshHostKeyFingerprint) Then
+                NewNode = True
+                Texte = "Opération de copie " & NomFtp & " Erreur : " & FTPMessage
+                AddLog(NewNode, Texte, False)
+                Exit Function
+            End If
+        Else
+            NewNode = False
+            Texte = "Debut Copie PC " & NomFichierFtp
+            AddLog(NewNode, Texte, False)
+            If Fonction = "$DIRPGM" Or Fonction = "$SYSTEM" Then
+                FileCopy(TestVSrvFolder & NomFichierFtp, DirTemp & NomFichierFtp)
+            Else
+                FileCopy(TestSrvFolder & NomFichierFtp, DirTemp & NomFichierFtp)
+            End If
+        End If
+
+        If FileExists(DirTemp & NomFichierFtp) Then
+            CopieZip(FileName, Fonction, VerOriginal, NomFichierFtp, CpyDirect)
+        Else
+            NewNode = False
+            Texte = "Fichier n'existe pas : " & DirTemp & NomFichierFtp
+            AddLog(NewNode, Texte, False)
+            Exit Function
+        End If
+
+        CopieFtp = True
+
+        Exit Function
+GestionErr:
+        Reponse = GestionErr(Me.Name & ".CopieFtp", "", True)
+        Select Case Reponse
+            Case 3
+                End
+            Case 4
+                Resume
+            Case 5
+                Resume Next
+        End Select
+
+    End Function
+
+    Private Function CopieLstMaj(NomFichierFtp As String, UrlFtp As String, BreakMessage As Boolean) As Boolean
+        Dim NomFichierLocal As String
+        Dim NewNode As Boolean = True
+        Dim Texte As String
+        Texte = "---Debut procédure---"
+        AddLog(NewNode, Texte, False)
+
+        NomFichierLocal = NomFichierFtp
+        NewNode = True
+        Texte = "Debut Copie Liste modules avec : " & UrlFtp.ToLower()
+        AddLog(NewNode, Texte, False)
+
+        Try
+            If My.Computer.FileSystem.FileExists(NomFichierFtp) Then
+                Texte = "Suppression avant download : " & NomFichierFtp
+                MessageLog(Texte)
+                Kill(NomFichierFtp)
+            End If
+        Catch ex As Exception
+            Texte = "KillFile Erreur : " & ex.Message()
+            MessageLog(Texte)
+        End Try
+
+        Try
+            If Not SDownload(UrlFtp.ToLower, NomFichierFtp, prmLogin, prmMP, prmSftp, host, portNumber, sshHostKeyFingerprint) Then
+                NewNode = True
+                Texte = "Opération de copie " & UrlFtp.ToLower & " " & FTPMessage
+                AddLog(NewNode, Texte, False)
+                MsgBox(FTPMessage & vbCrLf & UrlFtp.ToLower)
+                CopieLstMaj = False
+                Exit Function
+            End If
+        Catch ex As Exception
+            NewNode = False
+            Texte = "Erreur SDownload : " & ex.Message()
+            AddLog(NewNode, Texte, False)
+        End Try
+
+        If My.Computer.FileSystem.FileExists(NomFichierFtp) Then
+            LectureFichier(NomFichierFtp, BreakMessage)
+            CopieLstMaj = True
+            If Not ChkDelete.Checked Then
+                NewNode = False
+                Texte = "Supprime aprés lecture " & NomFichierFtp
+                AddLog(NewNode, Texte, False)
+                Try
+                    Kill(NomFichierFtp)
+                Catch ex As Exception
+                    NewNode = False
+                    Texte = "Erreur " & ex.Message
+                    AddLog(NewNode, Texte, False)
+                End Try
+            End If
+        Else
+            NewNode = False
+            Texte = "Fichier NomFichierFtp non trouvé"
+            AddLog(NewNode, Texte, False)
+        End If
+
+    End Function
+
+    Private Sub CopieZip(ByRef FileName As String, ByRef Fonction As String, ByRef VerOriginal As String, ByRef NomZip As String, ByRef CpyDirect As String)
+        On Error GoTo GestionErr
+
+        Dim FileNameNew As String
+        Dim NewName As String
+        Dim AA As Double
+        Dim DirDest As String
+        Dim Texte As String
+        Dim NewNode As Boolean
+
+
+        NewNode = False
+        Texte = "Extraction " & FileName
+        AddLog(NewNode, Texte, False)
+
+        If CpyDirect = "0" Then
+            NewNode = True
+            Texte = "ATTENTION mise à jour du programme " & FileName
+            AddLog(NewNode, Texte, False)
+            LanceMajVersion = True
+            DirDest = DirTemp
+            Fonction = ""
+        Else
+            Select Case UCase$(Fonction)
+                Case "$DIRPGM" : DirDest = DirMajVersion
+                Case "$SYSTEM" : DirDest = DirSystem
+                Case "$EXECUTE" : DirDest = DirTemp
+                Case "$TEMP" : DirDest = DirTemp
+                Case "$HELP" : DirDest = DirHelp
+                Case "$DATA" : DirDest = DataPath
+                Case "" : DirDest = DirApplic
+                Case Else
+                    NewNode = True
+                    Texte = "Fonction non prévu : " & Fonction
+                    AddLog(NewNode, Texte, False)
+                    Exit Sub
+            End Select
+        End If
+
+        NewNode = False
+        Texte = "DirDest=" & DirDest
+        AddLog(NewNode, Texte, False)
+
+        If UnZip(DirTemp & NomZip, DirDest) Then
+            NewNode = False
+            Texte = "Fichier copié vers " & DirDest
+            AddLog(NewNode, Texte, False)
+            On Error Resume Next
+            If CpyDirect = "0" Then
+                FileNameNew = DirMajVersion & FileName & ".new"
+                If FileExists(FileNameNew) Then
+                    Texte = "Supprime fichier existant : " & FileNameNew
+                    MessageLog(Texte)
+                    Kill(FileNameNew)
+                    If Err.Number = 0 Then
+                        Texte = "Suppression réussi"
+                        MessageLog(Texte)
+                    Else
+                        Texte = "Erreur suppression " & Err.Number & " " & Err.Description
+                        MessageLog(Texte)
+                    End If
+                End If
+
+                NewName = FileName & ".new"
+                NewNode = False
+                Texte = "Renome " & DirTemp & FileName & " en " & NewName
+                AddLog(NewNode, Texte, False)
+                My.Computer.FileSystem.RenameFile(DirTemp & FileName, NewName)
+                If Err.Number <> 0 Then
+                    Texte = "Erreur Renomage " & Err.Number & " " & Err.Description
+                    MessageLog(Texte)
+                End If
+
+                NewNode = False
+                Texte = "Move " & DirTemp & FileName & ".new en " & DirMajVersion & FileName & ".new"
+                AddLog(NewNode, Texte, False)
+                My.Computer.FileSystem.MoveFile(DirTemp & FileName & ".new", DirMajVersion & FileName & ".new")
+                If Err.Number <> 0 Then
+                    Texte = "Erreur Move " & Err.Number & " " & Err.Description
+                    MessageLog(Texte)
+                End If
+
+            End If
+
+            If Not ChkDelete.Checked Then
+                Kill(DirTemp & NomZip)
+                If Err.Number = 0 Then
+                    Texte = "Suppression fichier " & DirTemp & NomZip
+                    MessageLog(Texte)
+                Else
+                    Texte = "Erreur suppression " & DirTemp & NomZip & " Erreur : " & Err.Number & " " & Err.Description
+                    MessageLog(Texte)
+                End If
+            End If
+
+            On Error GoTo GestionErr
+            Select Case UCase$(Fonction)
+                Case "$TEMP", "$DATA"
+                    BaseDeRegistre.WriteString(&H80000001, ClefReg, FileName, VerOriginal)     'HKEY_CURRENT_USER
+                Case "$EXECUTE"
+                    NewNode = False
+                    Texte = "Exécution de : " & DirDest & FileName
+                    AddLog(NewNode, Texte, False)
+                    AA = Shell(DirDest & FileName, AppWinStyle.NormalFocus)
+            End Select
+        Else
+            NewNode = False
+            Texte = "Extraction impossible fichier " & NomZip & MsgErreur
+            AddLog(NewNode, Texte, True)
+        End If
+
+        System.Windows.Forms.Application.DoEvents()
+        Exit Sub
+
+GestionErr:
+        Reponse = GestionErr(Me.Name & ".CopieZip", "", True)
+        Select Case Reponse
+            Case 3
+                End
+            Case 4
+                Resume
+            Case 5
+                Resume Next
+        End Select
+
+    End Sub
+
+    Private Function LectureClef(ByVal Clef As String, ByVal ValDefaut As String) As String
+        Dim VLogin As String
+        VLogin = LectureXmlAttribute(Xml_Node2, Clef, "")
+        If VLogin.Length = 0 Then
+            Return ValDefaut
+        Else
+            Return DeCryptePO(VLogin)
+        End If
+    End Function
+
+    ' Lire le fichier issu du serveur
+    Private Sub LectureFichier(NomFileLstMaj As String, BreakMessage As Boolean)
+        Dim sTexte As String
+        Dim stTest As String = ""
+
+        ' CpyDirect a 1 permet d'identifier les fichier devant toujours etre copié deirectement
+
+        Try
+            LectureEnCours = True
+
+            Dim Pgm As String
+            Dim VerNew As String
+            Dim VerOld As String
+            Dim DirPgm As String
+            Dim NewNode As Boolean
+            Dim Texte As String
+
+
+            DirPgm = DirApplic
+
+            NewNode = False
+            Texte = "Ouvre " & NomFileLstMaj
+            AddLog(NewNode, Texte, False)
+
+            Dim Xml_doc As Xml.XmlDocument
+            Xml_doc = New Xml.XmlDocument()
+            Xml_doc.XmlResolver = Nothing
+            Xml_doc.Load(NomFileLstMaj)
+            Dim ListNode As Xml.XmlNode
+            For Each ListNode In Xml_doc.DocumentElement.ChildNodes
+
+                Dim nomStr As String = ListNode.Attributes("Nom").InnerText
+                Dim ExtStr As String = ListNode.Attributes("Ext").InnerText
+                Dim VerStr As String = ListNode.Attributes("Version").InnerText
+                Dim TailleStr As String = ListNode.Attributes("Taille").InnerText
+                Dim FonctionStr As String = ListNode.Attributes("Fonction").InnerText
+                Dim OrigineStr As String = ListNode.Attributes("Origine").InnerText
+                Dim CpyDirectStr As String = "1"
+                Try
+                    CpyDirectStr = ListNode.Attributes("CpyDirect").InnerText
+                Catch ex As Exception
+                    CpyDirectStr = "1"
+                End Try
+
+                Dim item As New ListViewItem(nomStr)
+
+                Dim NomOrigine As String = OrigineStr
+
+                If Len(NomOrigine) = 0 Then
+                    NomOrigine = nomStr
+                End If
+
+                Select Case UCase(FonctionStr)
+                    Case "$DIRPGM"
+                        DirPgm = DirMajVersion
+                    Case "$SYSTEM"
+                        DirPgm = DirSystem
+                    Case "$HELP"
+                        DirPgm = DirHelp
+                    Case "$TEMP"
+                        DirPgm = DirTemp
+                    Case Else
+                        DirPgm = DirApplic
+                End Select
+
+                If UCase$(ExtStr) = "EXE" Or UCase$(ExtStr) = "DLL" Then
+                    If FileExists(DirPgm & nomStr & "." & ExtStr) Then
+                        stTest = DirPgm & nomStr & "." & ExtStr
+                        VerOld = VersionPgm(stTest)
+                    Else
+                        VerOld = "0.0.0.0"
+                        stTest = "Fichier n'existe pas : " & DirPgm & nomStr & "." & ExtStr
+                        MessageLog(stTest)
+                    End If
+
+                    VerNew = VerStr
+                    If CompareVersion(VerNew, VerOld) Then
+                        sTexte = ">"
+                        NewNode = False : stTest = "Version <> " & nomStr & "." & ExtStr & " " & VerOld : AddLog(NewNode, stTest)
+                    Else
+                        sTexte = "<= "
+                        NewNode = False : stTest = nomStr & "." & ExtStr & " Version identique = " & VerStr : AddLog(NewNode, stTest)
+                    End If
+                Else
+                    Dim NomIniS As String
+                    If FonctionStr = "$DATA" Then
+                        NomIniS = nomStr & "." & ExtStr
+                        VerOld = BaseDeRegistre.ReadRegistre(&H80000001, ClefReg, NomIniS, "")
+                    Else
+                        If FileExists(DirPgm & nomStr.ToString & "." & ExtStr.ToString) Then
+                            VerOld = My.Computer.FileSystem.GetFileInfo(DirPgm & nomStr & "." & ExtStr).LastWriteTimeUtc
+                        Else
+                            If FonctionStr = "$TEMP" Then
+                                NomIniS = nomStr & "." & ExtStr
+                                VerOld = BaseDeRegistre.ReadRegistre(&H80000001, ClefReg, NomIniS, "")
+                            Else
+                                VerOld = ""
+                            End If
+                        End If
+                    End If
+
+                    Dim DateOld As Date = CDate("01/01/1900")
+                    Dim DateNew As Date = CDate("01/01/1900")
+                    If IsDate(VerOld) Then
+                        DateOld = CDate(VerOld)
+                        If DateOld.Hour = 0 And DateOld.Minute = 0 And DateOld.Second = 0 Then
+                            DateOld = DateOld.AddHours(23)
+                            DateOld = DateOld.AddMinutes(59)
+                            DateOld = DateOld.AddSeconds(59)
+                        End If
+                    End If
+
+                    If IsDate(VerStr) Then DateNew = CDate(VerStr)
+
+                    Dim NbdJour As Long
+                    NbdJour = DateDiff(DateInterval.Day, DateOld, DateNew)
+                    If NbdJour = 0 Then
+                        sTexte = "= "
+                        NewNode = False : stTest = nomStr & " Version identique = " & DateNew : AddLog(NewNode, stTest)
+                    Else
+                        If NbdJour > 0 Then
+                            sTexte = ">"
+                            NewNode = False : stTest = "Version > " & nomStr & "." & ExtStr & " " & DateNew & " > " & DateOld & " Nbr Jour=" & NbdJour : AddLog(NewNode, stTest)
+                        Else
+                            sTexte = "<"
+                            NewNode = False : stTest = "Version < " & nomStr & "." & ExtStr & " " & DateNew & " < " & DateOld & " Nbr Jour=" & NbdJour : AddLog(NewNode, stTest)
+                        End If
+                    End If
+                End If
+
+                item.SubItems.Add(ExtStr)
+                item.SubItems.Add(VerStr)
+                item.SubItems.Add(sTexte)
+                item.SubItems.Add(VerOld)
+                item.SubItems.Add(TailleStr)
+                item.SubItems.Add(FonctionStr)
+                item.SubItems.Add(NomOrigine)
+                item.SubItems.Add(CpyDirectStr)
+
+                If sTexte = ">" Then
+                    item.ForeColor = ColorTranslator.FromOle(QBColor(12))
+                    item.SubItems(0).ForeColor = ColorTranslator.FromOle(QBColor(12))
+                    item.SubItems(1).ForeColor = ColorTranslator.FromOle(QBColor(12))
+                    item.SubItems(2).ForeColor = ColorTranslator.FromOle(QBColor(12))
+                    item.SubItems(3).ForeColor = ColorTranslator.FromOle(QBColor(12))
+                    item.SubItems(4).ForeColor = ColorTranslator.FromOle(QBColor(12))
+                    item.SubItems(5).ForeColor = ColorTranslator.FromOle(QBColor(12))
+                    item.Checked = True
+                    NbrSel += 1
+                    LenSel += item.SubItems(5).Text
+                End If
+
+                LstV.Items.Add(item)
+
+            Next ListNode
+
+            If LstV.Items.Count > 1 Then
+                LstV.Visible = True
+                sTexte = NbrSel & " modules à mettre à jour"
+            Else
+                sTexte = "Aucun module à mettre à jour"
+            End If
+
+            If BreakMessage Then
+                MsgBox(sTexte)
+            End If
+            NewNode = False
+            Texte = "Fin lecture " & sTexte
+            AddLog(NewNode, Texte, False)
+            MajPanels()
+            LectureEnCours = False
+        Catch ex As Exception
+            MsgBox("Erreur LectureFichier " & ex.Message())
+        End Try
+    End Sub
+
+
+    Private Function LectureXmlAttribute(PrmXmlNode As Xml.XmlNode, NomAttribut As String, Optional ValDefaut As String = "") As String
+        Dim ValAttribute As String
+        Try
+            ValAttribute = PrmXmlNode.Attributes(NomAttribut).InnerText
+            Dim Msg As String = NomAttribut & " =" & ValAttribute
+            MessageLog(Msg)
+        Catch ex As Exception
+            ValAttribute = ValDefaut
+            Dim ErrMsg As String = "LectureXmlAttribute " & NomAttribut & " non trouvé de " & PrmXmlNode.Name
+            MessageLog(ErrMsg)
+        End Try
+        Return ValAttribute
+    End Function
+
+
+    Private Sub List1_AddItem(ByRef NewNode As Boolean, ByRef Txt As String, IsRouge As Boolean)
+        Dim Nd As TreeNode
+        If NewNode Then
+            KeyNode1 = KeyNode1 + 1
+            Nd = Trv1.Nodes.Find("R1", True)(0).Nodes.Add("K" & KeyNode1, Txt)
+        Else
+            KeyNode2 = KeyNode2 + 1
+            Nd = Trv1.Nodes.Find("K" & KeyNode1, True)(0).Nodes.Add("L" & KeyNode2, Txt)
+        End If
+
+        If IsRouge Then
+            Nd.ForeColor = Color.Red
+            Nd.Parent.ForeColor = Color.Red
+            Nd.Parent.Expand()
+        End If
+
+    End Sub
+
+    Private Sub MajPanels()
+        If NbrSel = 0 Then
+            CmdMAJ0.Visible = False
+            CmdMAJ1.Visible = False
+            Stb.Items(1).Text = ""
+            Stb.Items(2).Text = ""
+        Else
+            CmdMAJ0.Visible = True
+            CmdMAJ1.Visible = CmdSearch1.Visible
+            Stb.Items(1).Text = "Nombre fichier " & NbrSel
+            Stb.Items(2).Text = "A copier " & LenSel & "  (" & Trim(Format(LenSel / 1024, "### ### ##0Ko")) & ")"
+        End If
+    End Sub
+
+    Public Function RetourDir(ByRef StartDir As String, ByRef Titre As String) As String
+        FolderBrowserDialog1.Description = Titre
+        FolderBrowserDialog1.SelectedPath = StartDir
+        FolderBrowserDialog1.ShowDialog()
+        RetourDir = FolderBrowserDialog1.SelectedPath
+    End Function
+
+    Private Sub TestEtCopieZLib()
+        Dim ZLibMajV As String
+        Dim ZLibSystem As String
+
+        Dim NewNode As Boolean
+        Dim Texte As String
+
+        Try
+            ZLibMajV = DirMajVersion & "ZLib.Dll"
+            ZLibSystem = DirSystem & "ZLib.Dll"
+
+            If Not FileExists(ZLibSystem) Then
+                If FileExists(ZLibMajV) Then
+                    NewNode = False
+                    Texte = "TestEtCopieZLib Copie " & ZLibMajV & " vers " & ZLibSystem
+                    AddLog(NewNode, Texte)
+                    FileCopy(ZLibMajV, ZLibSystem)
+                Else
+                    NewNode = False
+                    Texte = "TestEtCopieZLib Source n'existe pas " & ZLibMajV
+                    AddLog(NewNode, Texte)
+                End If
+            Else
+                NewNode = False
+                Texte = "TestEtCopieZLib Cible existe déja " & ZLibSystem
+                AddLog(NewNode, Texte)
+            End If
+        Catch ex As Exception
+            NewNode = False
+            Texte = "TestEtCopieZLib Erreur : " & ex.Message
+            AddLog(NewNode, Texte)
+        End Try
+    End Sub
+
+
+    Private Function VersionPgm(ByRef ProgrammeName As String) As String
+        ' Gére que la version de l'application qui doit mettre a jour le logiciel ( Pgm en cours d'exécution )
+
+        Try
+            VersionPgm = _
+                System.Diagnostics.FileVersionInfo.GetVersionInfo(ProgrammeName).FileMajorPart & "." & _
+                System.Diagnostics.FileVersionInfo.GetVersionInfo(ProgrammeName).FileMinorPart & "." & _
+                System.Diagnostics.FileVersionInfo.GetVersionInfo(ProgrammeName).FileBuildPart & "." & _
+                System.Diagnostics.FileVersionInfo.GetVersionInfo(ProgrammeName).FilePrivatePart
+
+        Catch ex As Exception
+            VersionPgm = "0.0.0.0"
+            Dim msgerr As String = "Erreur VersionPgm = " & ex.Message()
+            MessageLog(msgerr)
+        End Try
+    End Function
+
+    Private Sub CmdLocal_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdLocal.Click
+        Dim ZipName As String
+        Dim Path As String
+        Dim NewNode As Boolean
+        Dim Texte As String
+
+        On Error GoTo GestionErr
+
+        If Not My.Computer.FileSystem.DirectoryExists(DirApplic) Then
+            MsgBox("Dossier du programme n'existe pas" & vbCrLf & DirApplic)
+            Exit Sub
+        End If
+
+        VersionFtp = False
+        Reponse = MsgBox("Avez vous déja téléchargé le fichier de mise à jour (version.zip)", vbQuestion + vbYesNo, "Recherche manuelle")
+        If Reponse = 7 Then
+            Texte = "Enregistrez le fichier sur votre PC" & Constants.vbCrLf & "puis indiquez au programme l'emplacement que vous avez choisi"
+            MsgBox(Texte)
+            Process.Start(ZipLocal)
+        End If
+
+recherche:
+        Path = CheminAvecFin(RetourDir("C:\", "Ou est le fichier version.zip"))
+        If Len(Path) < 3 Then Exit Sub
+        ZipName = Path & "version.zip"
+        If Not FileExists(ZipName) Then
+            Texte = "Fichier version.zip n'existe pas dans le dossier " & Path
+            MessageLog(Texte)
+            Reponse = MsgBox("Fichier version.zip n'existe pas dans ce dossier" & Constants.vbCrLf & Path & Constants.vbCrLf & "Voulez vous choisir un autre dossier", vbQuestion + vbYesNo)
+            If Reponse = 7 Then
+                Exit Sub
+            End If
+            GoTo recherche
+        End If
+
+        Cursor.Current = Cursors.WaitCursor
+        NewNode = True
+        Texte = "---Debut procédure---"
+        AddLog(NewNode, Texte, False)
+        Texte = "Decompresse " & Path & "version.zip"
+        MessageLog(Texte)
+        Dim Ok As Boolean = UnZip(ZipName, DirTemp)
+
+        If Ok Then
+            LectureFichier(NameLstModule, True)
+            Texte = "Exit Fin CmdLocal_Click"
+            MessageLog(Texte)
+        End If
+
+        CmdSearch0.Enabled = False
+        CmdSearch1.Enabled = False
+        CmdLocal.Enabled = False
+        CmdMAJ0.Visible = True
+        Cursor.Current = Cursors.Default
+        Exit Sub
+
+GestionErr:
+        Reponse = GestionErr(Me.Name & ".CmdLocal_Click", "", True)
+        Select Case Reponse
+            Case 3
+                End
+            Case 4
+                Resume
+            Case 5
+                Resume Next
+        End Select
+
+    End Sub
+
+    Private Sub CmdLog_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdLog.Click
+        Dim PgmId As Double
+        Dim Texte As String
+
+        Try
+            FileClose(Num_File_Log)
+            PgmId = Shell("NotePad.exe " & FileEspion, AppWinStyle.MaximizedFocus)
+            If PgmId = 0 Then
+                MsgBox("Impossible d ouvrir NodePad.Exe pour le fichier" & vbCrLf & FileEspion)
+            End If
+            ModGestionErr.Ouverture_fichier_Log(True)
+        Catch ex As Exception
+            Texte = "Erreur :" & ex.Message
+            MsgBox(Texte)
+        End Try
+
+    End Sub
+
+    Private Sub CmdMAJ_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdMAJ0.Click, CmdMAJ1.Click
+        Dim IndexTest As Short
+        IndexTest = eventSender.tag
+        Dim I As Short
+        Dim NomModule As String
+        Dim NomFichier As String
+        Dim NomFichierFtp As String
+        Dim NomZip As String
+        Dim SizeTotal As Integer
+        Dim SizeTrfr As Integer
+        Dim Pourcent As Short
+        Dim NbrDllSel As Short
+        Dim CpyDirect As String
+        Dim NewNode As Boolean
+        Dim Texte As String
+
+        Texte = ""
+        On Error GoTo GestionErr
+        Cursor.Current = Cursors.WaitCursor
+
+        If PrmExec = "FORMULE" Then
+            For I = 0 To LstV.Items.Count - 1
+                If LstV.Items(I).Checked Then
+                    If UCase$(LstV.Items(I).Text) = "ROB_PARFUMERIE" Or UCase$(LstV.Items(I).Text) = "ROB_AROMES" Then
+                        NbrDllSel += 1
+                    End If
+                End If
+            Next
+            If NbrDllSel > 1 Then
+                Cursor.Current = Cursors.Default
+                MsgBox("Choisir entre Parfumerie et Aromes")
+                Exit Sub
+            End If
+        End If
+
+        ' Pourcentage de ce qui doit etre mis a jour
+        For I = 0 To LstV.Items.Count - 1
+            If LstV.Items(I).Checked Then
+                SizeTotal += Val(LstV.Items(I).SubItems(5).Text)
+            End If
+        Next I
+
+        Gag.Visible = True
+        For I = 0 To LstV.Items.Count - 1
+            If LstV.Items(I).Checked Then
+                MajFaite = True
+                If Len(Trim$(LCase$(LstV.Items(I).SubItems(1).Text))) > 1 Then
+                    NomModule = LstV.Items(I).Text & "." & LstV.Items(I).SubItems(1).Text
+                    If Trim$(LstV.Items(I).SubItems(1).Text) <> "zip" Then
+                        NomFichierFtp = LstV.Items(I).Text & "." & Trim$(LstV.Items(I).SubItems(1).Text) & ".zip"
+                        NomZip = ConvertName(NomModule) & ".zip"
+                    Else
+                        NomFichierFtp = LstV.Items(I).Text & "." & Trim$(LstV.Items(I).SubItems(1).Text)
+                        NomZip = ConvertName(NomModule)
+                    End If
+                Else
+                    NomModule = LstV.Items(I).Text
+                    NomFichierFtp = LstV.Items(I).Text & ".zip"
+                End If
+                NewNode = True
+                Texte = "Mise à jour : " & NomModule & " par NomFtp : " & NomFichierFtp
+                AddLog(NewNode, Texte)
+                CpyDirect = LstV.Items(I).SubItems(8).Text
+
+                If VersionFtp Then
+                    If Not CopieFtp(LCase$(NomModule), LstV.Items(I).SubItems(6).Text, IndexTest, LstV.Items(I).SubItems(2).Text, NomFichierFtp, LstV.Items(I).SubItems(7).Text, CpyDirect) Then
+                        MsgBox("Fichier non disponible sur le serveur FTP" & vbCrLf & NomFichierFtp)
+                    End If
+                Else
+                    CopieZip(LCase$(NomModule), LstV.Items(I).SubItems(6).Text, LstV.Items(I).SubItems(2).Text, NomZip, CpyDirect)
+                End If
+
+                LstV.Items(I).ForeColor = ColorTranslator.FromOle(QBColor(1))
+                LstV.Items(I).Checked = False
+                SizeTrfr += Val(LstV.Items(I).SubItems(5).Text)
+                Pourcent = SizeTrfr / SizeTotal * 100
+                If Pourcent <= Gag.Maximum Then
+                    Gag.Value = Pourcent
+                Else
+                    Gag.Value = Gag.Maximum
+                End If
+                System.Windows.Forms.Application.DoEvents()
+            End If
+        Next I
+        BaseDeRegistre.WriteString(&H80000001, ClefReg, "Dossier_" & PrmExec, CheminAvecFin(LblDir0.Text))
+
+        NewNode = True
+        Texte = "Fin procédure"
+        AddLog(NewNode, Texte)
+
+        Gag.Visible = False
+        CmdMAJ0.Enabled = False
+        CmdMAJ1.Enabled = False
+        CmdLog.Visible = True
+        Cursor.Current = Cursors.Default
+        Exit Sub
+
+GestionErr:
+        Reponse = GestionErr(Me.Name & ".CmdMAJ_Click", "", True)
+        Select Case Reponse
+            Case 3
+                End
+            Case 4
+                Resume
+            Case 5
+                Resume Next
+        End Select
+
+        Exit Sub
+
+    End Sub
+
+    Private Sub CmdRight_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdRight.Click
+
+        Try
+            If Not IsAdmin() Then
+                Dim Msg As String = "ATTENTION ce programme doit etre exécuté avec les droits administrateur" & vbCrLf &
+                    "si ce n'est pas le cas choisissez Non et recommencez avec les droits administrateur" & vbCrLf & vbCrLf &
+                    "Pour executer un programme avec les droits administrateurs" & vbCrLf &
+                    "cliquez avec le bouton droit sur le raccourçi, et choisissez" & vbCrLf &
+                    "Executer en tant qu'administrateur"
+                Reponse = MsgBox(Msg, vbQuestion + vbCritical + vbYesNo)
+                If Reponse = 7 Then
+                    Exit Sub
+                End If
+            End If
+            frmDroits.DirApplic = DirApplic
+            frmDroits.DirMajVersion = DirMajVersion
+            frmDroits.ShowDialog()
+        Catch ex As Exception
+            MsgBox("CmdRight_Click Erreur " & ex.Message())
+        End Try
+
+    End Sub
+
+    Private Sub CmdSearch_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdSearch0.Click, CmdSearch1.Click
+        ' IndexTest = 0 Standard  = 1 Test
+
+        Dim IndexTest As Short
+        IndexTest = eventSender.tag
+
+        If Not My.Computer.FileSystem.DirectoryExists(DirApplic) Then
+            MsgBox("Dossier du programme n'existe pas" & vbCrLf & DirApplic)
+            Exit Sub
+        End If
+
+        Cursor.Current = Cursors.WaitCursor
+        If IndexTest = 0 Then
+            CmdSearch0.Enabled = False
+        Else
+            CmdSearch1.Enabled = False
+        End If
+
+        VersionFtp = True
+        NbrSel = 0
+        LenSel = 0
+
+        LstV.Items.Clear()
+
+        If IndexTest = 0 Then
+            If Not CopieLstMaj(NameLstModule, prmUrl & IniSrvFolder & "lstmajv2.xml", True) Then
+                If IndexTest = 0 Then
+                    CmdSearch0.Enabled = True
+                Else
+                    CmdSearch1.Enabled = True
+                End If
+                Exit Sub
+            End If
+        Else
+            LstV.Items.Clear()
+            NameLstModule = TestSrvFolder & "lstmajv2.xml"
+            LectureFichier(NameLstModule, True)
+        End If
+
+        CmdSearch0.Enabled = False
+        CmdSearch1.Enabled = False
+        Trv1.Nodes(0).Expand()
+        Cursor.Current = Cursors.Default
+
+        Dim Texte As String = "Exit Fin CmdSearch_Click"
+        MessageLog(Texte)
+    End Sub
+
+    Private Sub FrmMajVersion_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        Dim Etape As Short
+        Dim NewNode As Boolean
+        Dim Texte As String
+
+        On Error GoTo GestionErr
+
+        Me.SetBounds(Me.Left, 0, Me.Width, Screen.PrimaryScreen.Bounds.Height - 67)
+        MyBase.Text = MyBase.Text & " V" & My.Application.Info.Version.ToString
+        ClefReg = "SOFTWARE\Elletia\MajVersion"
+
+        Trv1.Nodes.Add("R1", "Log")
+        Trv1.Nodes(0).Expand()
+
+        Etape = 1
+        DirTemp = CheminAvecFin(My.Computer.FileSystem.SpecialDirectories.Temp)
+        DirMajVersion = CheminAvecFin(My.Application.Info.DirectoryPath)
+        DirSystem = Environ("windir")
+        If Not My.Computer.FileSystem.DirectoryExists(DirSystem) Then DirSystem = "C:\Windows\"
+        DirSystem = CheminAvecFin(DirSystem)
+        DirHelp = DirSystem & "Help\"
+        HelpProvider1.HelpNamespace = DirHelp & "MajVersionV2.chm"
+
+        If Not My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
+            MsgBox("Il faut exécuter ce programme en mode administrateur" & vbCrLf &
+                      "Voir dans l'aide chapitre Première utilisation", MsgBoxStyle.Exclamation)
+            Help.ShowHelp(Me, HelpProvider1.HelpNamespace, HelpNavigator.TopicId, "2")
+
+        End If
+
+        Etape = 2
+        FileEspion = DirTemp & "Espion_" & Format(Now, "yyyyMMdd_hhmmss") & ".Log"
+
+        Etape = 3
+        Ouverture_fichier_Log(False)
+        MessageLog("Ouverture MajVersionV2.Exe V" & My.Application.Info.Version.ToString)
+        MessageLog("FileEspion=" & FileEspion)
+        MessageLog("Command=" & Command())
+        MessageLog("DirMajVersion=" & DirMajVersion)
+        MessageLog("DirSystem=" & DirSystem)
+        MessageLog("DirHelp=" & DirHelp)
+
+        LanceMajVersion = False
+
+        Etape = 4
+        LstV.Columns.Add("", "Modules", 133)
+        LstV.Columns.Add("", "Ext", 40)
+        LstV.Columns.Add("", "Version Internet", 150)
+        LstV.Columns.Add("", "<=>", 27)
+        LstV.Columns.Add("", "Version PC", 150)
+        LstV.Columns.Add("", "Taille Zip", 67)
+        LstV.Columns.Add("", "Fonction", 67)
+        LstV.Columns.Add("", "Origine", 133)
+        LstV.Columns.Add("", "CpyDirect", 100)
+
+        LstV.View = System.Windows.Forms.View.Details
+        LstV.Items.Clear()
+
+        Etape = 5
+        Etape = 6
+        NameLstModule = DirTemp & "lstmajv2.xml"
+        MessageLog("NameLstModule=" & NameLstModule)
+
+        If Len(Command()) = 0 Then
+            PrmExec = "PARAM"
+        Else
+            PrmExec = UCase$(Command())
+        End If
+
+        FileXML = DirMajVersion & "MajVersionIni2.XML"
+
+        MessageLog("Charge XML du fichier " & FileXML)
+        XmlDoc = New Xml.XmlDocument()
+        XmlDoc.XmlResolver = Nothing
+        XmlDoc.Load(FileXML)
+        Xml_Node = XmlDoc.FirstChild
+
+        TestVSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\MajVersion\"
+        CmdSearch1.Visible = DirExists("D:\Pgm6\ExpoPC")
+
+        Etape = 7
+        If PrmExec = "PARAM" Then
+            FrmShortCut.ShowDialog()
+
+            If PrmExec = "PARAM" Then
+                Me.Close()
+                End ' Termine l'application si l'utililsateur crée son lien et quitte le programme sans choisir une option
+            End If
+        End If
+
+        If ChargeNoeux(PrmExec) Then
+            ChargeParametre()
+        Else
+            MessageLog("Balise " & PrmExec & " non trouvé dans le fichier XML " & FileXML)
+            MsgBox("Balise " & PrmExec & " non trouvé dans le fichier XML " & Constants.vbCrLf & FileXML)
+            Me.Close()
+            End
+        End If
+        MsgBox("ATTENTION quitter tous les programmes de cette application avant de lancer la mise à jour", MsgBoxStyle.Exclamation, IniApplication)
+
+        Etape = 8
+        MessageLog("prmUrl=" & prmUrl)
+        MessageLog("Windows Version " & My.Computer.Info.OSFullName & " " & My.Computer.Info.OSVersion & " " & My.Computer.Info.OSPlatform)
+        MessageLog("IsAdmin=" & IsAdmin())
+        MessageLog("IsWindowsSeven=" & IsWindowsSeven())
+
+        Exit Sub
+
+GestionErr:
+        NewNode = True
+        Texte = "Etape=" & Etape
+        Reponse = GestionErr(Me.Name & ".Form_Load", Texte, NewNode)
+        Select Case Reponse
+            Case 3
+                End
+            Case 4
+                Resume
+            Case 5
+                Resume Next
+        End Select
+
+    End Sub
+
+    Private Sub FrmMajVersion_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Dim PgmId As Double
+        Dim CmdLine As String
+        Dim NewNode As Boolean
+        Dim Texte As String
+        Try
+            Me.Hide()
+            If LanceMajVersion Then
+                CmdLine = DirMajVersion & "MajVersionV2_2.Exe " & DirMajVersion
+                NewNode = True : Texte = "Appel " & CmdLine : AddLog(NewNode, Texte)
+                PgmId = Shell(CmdLine, vbHide)
+            End If
+
+            NewNode = True : Texte = "Fermeture programme" : AddLog(NewNode, Texte)
+
+        Catch ex As Exception
+            Texte = "FrmMajVersion_FormClosed Erreur : " & ex.Message()
+            MessageLog(Texte)
+        End Try
+
+    End Sub
+
+    Private Sub LblDir_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LblDir0.Click, LblDir1.Click, LblDir2.Click
+        Dim Index As Short
+        Index = eventSender.tag
+        Dim NomRep As String = ""
+        Dim CheminActuel As String = ""
+        Dim Texte As String
+
+        If MajFaite Then
+            MsgBox("Modification dossier impossible aprés mise à jour")
+            Exit Sub
+        End If
+
+        Select Case Index
+            Case 0 : CheminActuel = LblDir0.Text
+            Case 1 : CheminActuel = LblDir1.Text
+            Case 2 : CheminActuel = LblDir2.Text
+        End Select
+
+        If Not My.Computer.FileSystem.DirectoryExists(CheminActuel) Then
+            CheminActuel = DirApplic
+        End If
+
+        Select Case Index
+            Case 0 : NomRep = RetourDir(CheminActuel, "Recherche " & LblTitre0.Text)
+            Case 1 : NomRep = RetourDir(CheminActuel, "Recherche " & LblTitre1.Text)
+            Case 2 : NomRep = RetourDir(CheminActuel, "Recherche " & LblTitre2.Text)
+        End Select
+
+        If My.Computer.FileSystem.DirectoryExists(NomRep) Then
+            If Index = 0 Then
+                CmdSearch0.Visible = True
+            End If
+            Select Case Index
+                Case 0 : LblDir0.Text = NomRep
+                Case 1 : LblDir1.Text = NomRep
+                Case 2 : LblDir2.Text = NomRep
+            End Select
+            If Index = 2 Then
+                CmdSearch0.Enabled = True
+                CmdSearch1.Enabled = True
+            End If
+            Select Case Index
+                Case 0 : Texte = "Change " & LblTitre0.Text & "=" & LblDir0.Text : MessageLog(Texte)
+                Case 1 : Texte = "Change " & LblTitre1.Text & "=" & LblDir1.Text : MessageLog(Texte)
+                Case 2 : Texte = "Change " & LblTitre2.Text & "=" & LblDir2.Text : MessageLog(Texte)
+            End Select
+
+        End If
+        DirApplic = CheminAvecFin(LblDir0.Text)
+        DirTemp = CheminAvecFin(LblDir1.Text)
+        DataPath = CheminAvecFin(LblDir2.Text)
+
+        Try
+            If Index = 2 Then
+                If CType(eventSender.ForeColor, Drawing.Color) = Drawing.Color.Red Then
+                    eventSender.ForeColor = Drawing.Color.Black
+                End If
+            End If
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub LstV_ItemCheck(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ItemCheckEventArgs) Handles LstV.ItemCheck
+        If LectureEnCours Then Exit Sub
+        Dim MyListItem As ListViewItem
+        MyListItem = LstV.Items(eventArgs.Index)
+
+        If eventArgs.NewValue Then
+            NbrSel += 1
+            LenSel += MyListItem.SubItems(5).Text
+        Else
+            NbrSel -= 1
+            LenSel -= MyListItem.SubItems(5).Text
+
+        End If
+        MajPanels()
+    End Sub
+
+    ' Choix du fichier de configuration
+    Private Sub CmdConfig_Click(sender As System.Object, e As System.EventArgs) Handles CmdConfig.Click
+        Dim SelDir As String
+        Dim PathXML As String
+        Dim NewFile As String
+        Dim OutFile As String
+        Dim Msg As String
+
+        Msg = "Indiquez au programme le dossier ou vous avez enregistré le fichier de configuration" & vbCrLf &
+            "Voulez-vous continuer"
+        Reponse = MsgBox(Msg, vbQuestion + vbYesNo)
+        If Reponse = 6 Then
+            SelDir = My.Computer.FileSystem.SpecialDirectories.MyDocuments
+            PathXML = CheminAvecFin(RetourDir(SelDir, "Ou est le fichier de configuration"))
+            If Len(PathXML) < 3 Then Exit Sub
+            NewFile = PathXML & "MajVersionIni2.XML"
+            OutFile = DirMajVersion & "MajVersionIni2.XML"
+            If FileExists(NewFile) Then
+                Msg = "CmdConfig_Click Copie " & NewFile & " vers " & OutFile
+                MessageLog(Msg)
+                FileCopy(NewFile, OutFile)
+            Else
+                MsgBox("Fichier n'esxiste pas dans cet emplacement" & vbCrLf & NewFile)
+            End If
+        End If
+
+    End Sub
+
+End Class
