@@ -762,13 +762,13 @@ GestionErr:
         If NbrSel = 0 Then
             CmdMAJ0.Visible = False
             CmdMAJ1.Visible = False
+            Stb.Items(0).Text = ""
             Stb.Items(1).Text = ""
-            Stb.Items(2).Text = ""
         Else
             CmdMAJ0.Visible = True
             CmdMAJ1.Visible = CmdSearch1.Visible
-            Stb.Items(1).Text = "Nombre fichier " & NbrSel
-            Stb.Items(2).Text = "A copier " & LenSel & "  (" & Trim(Format(LenSel / 1024, "### ### ##0Ko")) & ")"
+            Stb.Items(0).Text = "Nombre fichier " & NbrSel
+            Stb.Items(1).Text = "A copier " & LenSel & "  (" & Trim(Format(LenSel / 1024, "### ### ##0Ko")) & ")"
         End If
     End Sub
 
