@@ -1,0 +1,20 @@
+Imports System.IO
+
+''' <summary>Job 4 : le noeud livré dans MajVersionIni2.XML se charge.</summary>
+Public Class DemarrageTests
+    <Fact>
+    Public Sub NoeudLivreChargeDossierServeurEtLogin()
+        Dim Pgm As String = Dossier()
+        Using Reg As New Registre()
+            Reg.Pose("Dossier_DEMO", Pgm)
+            Dim F As FrmMajVersion = Fenetre(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MajVersionIni2.XML")), "DEMO", Dossier())
+            Assert.Equal(Pgm, Lire(F, "DirApplic"))
+            Assert.Equal(Pgm, F.LblDir0.Text)
+            Assert.Equal("ftp://127.0.0.1:2121/", Lire(F, "prmUrl"))
+            Assert.Equal("demo/", Lire(F, "IniSrvFolder"))
+            Assert.Equal("majuser", Lire(F, "prmLogin"))
+            Assert.Equal("majpass", Lire(F, "prmMP"))
+            Assert.False(CBool(Appel(F, "ChargeNoeux", "INCONNU")))
+        End Using
+    End Sub
+End Class
