@@ -65,14 +65,12 @@ Module Outils
 
     ''' <summary>
     ''' Un message (MsgBox) bloquerait le test : une minuterie du fil du test ferme chaque fenêtre
-    ''' modale, garde son titre dans Messages, et le test échoue sur ses vérifications.
+    ''' modale, et le test échoue sur ses vérifications au lieu d'attendre.
     ''' </summary>
-    Public ReadOnly Messages As New List(Of String)
     Public Sub SansMessages()
         Dim Minuterie As New Timer With {.Interval = 300}
         AddHandler Minuterie.Tick, Sub()
                                        For Each Fen As Form In Application.OpenForms.OfType(Of Form)().Where(Function(M) M.Modal).ToArray()
-                                           Messages.Add(Fen.Text)
                                            Fen.Close()
                                        Next
                                    End Sub
