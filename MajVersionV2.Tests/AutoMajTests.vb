@@ -2,9 +2,12 @@ Imports System.IO
 
 ''' <summary>Jobs 13 et 14 : MajVersionV2_2.Exe met en place le MajVersionV2.Exe reçu.</summary>
 Public Class AutoMajTests
-    <Fact>
-    Public Sub ModuleCpyDirect0EstMisEnPlaceParMajVersionV2_2()
-        Dim DirMaj As String = Dossier(), DirTemp As String = Dossier()
+    <Theory>
+    <InlineData("")>
+    <InlineData("Mise  a jour\")>
+    Public Sub ModuleCpyDirect0EstMisEnPlaceParMajVersionV2_2(SousDossier As String)
+        Dim DirMaj As String = Dossier() & SousDossier, DirTemp As String = Dossier()
+        Directory.CreateDirectory(DirMaj)
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MajVersionV2_2.Exe"), DirMaj & "MajVersionV2_2.Exe")
         File.WriteAllText(DirMaj & "MajVersionV2.Exe", "ancien")
         Zip(DirTemp & "majversionv2.exe.zip", "majversionv2.exe", "nouveau")

@@ -1232,7 +1232,7 @@ GestionErr:
         Try
             Me.Hide()
             If LanceMajVersion Then
-                CmdLine = DirMajVersion & "MajVersionV2_2.Exe " & DirMajVersion
+                CmdLine = """" & DirMajVersion & "MajVersionV2_2.Exe"" """ & DirMajVersion & """"
                 NewNode = True : Texte = "Appel " & CmdLine : AddLog(NewNode, Texte)
                 PgmId = Shell(CmdLine, vbHide)
             End If

@@ -1,13 +1,14 @@
 Module MajVersionV22
 
     ''' <summary>
-    ''' Lancé par MajVersionV2.Exe à sa fermeture, avec son dossier en argument (terminé par "\").
+    ''' Lancé par MajVersionV2.Exe à sa fermeture, avec son dossier entre guillemets en argument
+    ''' (terminé par "\").
     ''' Attend la fin de MajVersionV2, puis remplace chaque fichier &lt;nom&gt; du dossier par
     ''' &lt;nom&gt;.new. Le nom est comparé sans tenir compte de la casse, comme sous Windows, et le
     ''' fichier remplacé garde son propre nom (majversionv2.exe.new remplace MajVersionV2.Exe).
     ''' </summary>
     Sub Main()
-        Dim Dossier As String = Trim(Command())
+        Dim Dossier As String = Trim(Command()).Trim(""""c)
         Dim NomFichier As String
         Dim Cible As String
 
