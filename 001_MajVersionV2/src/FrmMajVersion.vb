@@ -514,7 +514,7 @@ GestionErr:
                     NewNode = False
                     Texte = "Exécution de : " & DirDest & FileName
                     AddLog(NewNode, Texte, False)
-                    AA = Shell(DirDest & FileName, AppWinStyle.NormalFocus)
+                    AA = Shell("""" & DirDest & FileName & """", AppWinStyle.NormalFocus)
             End Select
         Else
             NewNode = False
