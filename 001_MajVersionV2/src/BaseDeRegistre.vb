@@ -40,12 +40,12 @@ Module BaseDeRegistre
     Public Function DeleteRegistre(ByRef Registre As Integer, ByRef Section As String, ByRef Clef As String) As Boolean
         Dim RegKey As RegistryKey
 
-        ' Section is deleted from the HKEY_CURRENT_USER root whatever Registre is, and Clef from
-        ' the chosen root. False means a missing value raises no error.
+        ' Clef is deleted from the subkey Section of the chosen root. False means a missing value
+        ' raises no error.
         If Not isInit Or LastRegistre <> Registre Then Init_Reg(Registre)
-        RegKey = Registry.CurrentUser
-        RegKey.DeleteValue(Section, False)
-        BRegKey.DeleteValue(Clef, False)
+        RegKey = BRegKey.OpenSubKey(Section, True)
+        RegKey.DeleteValue(Clef, False)
+        RegKey.Close()
         DeleteRegistre = True
     End Function
 

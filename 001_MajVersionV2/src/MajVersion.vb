@@ -24,7 +24,11 @@ Module MajVersion
         Return My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)
     End Function
     Public Function IsNameExist(ByVal StrUser As String) As Boolean
-        Return My.User.Name(StrUser).ToString
+        Try
+            Return New Security.Principal.NTAccount(StrUser).Translate(GetType(Security.Principal.SecurityIdentifier)) IsNot Nothing
+        Catch ex As Security.Principal.IdentityNotMappedException
+            Return False
+        End Try
     End Function
     Public Sub ProcessLauncher(ByVal FileName As String, ByVal Args As String)
         ''' ATTENTION il ne le faut pas utiliser ProcessLauncher pour faire un Install 
