@@ -84,6 +84,7 @@ Module BaseDeRegistre
             BRegKey.Close()
 
         Catch err As Exception
+            If Not IsNothing(RegKey) Then RegKey.Close()
             ReadRegistre = Defaut
         End Try
     End Function
@@ -126,6 +127,7 @@ Module BaseDeRegistre
             ' Stored as UTF-16: "AB" becomes 41 00 42 00. SetValue failures are swallowed, but
             ' CreateSubKey failures reach the caller.
             RegKey.SetValue(Valeur, UnicodeStringToBytes(Value), RegistryValueKind.Binary)
+            RegKey.Close()
         Catch err As Exception
         End Try
     End Sub
@@ -138,6 +140,7 @@ Module BaseDeRegistre
             ' Every exception here is swallowed, including those from Init_Reg and CreateSubKey,
             ' so the caller cannot tell whether the write happened.
             RegKey.SetValue(Valeur, Value, RegistryValueKind.DWord)
+            RegKey.Close()
         Catch err As Exception
         End Try
     End Sub
@@ -151,6 +154,7 @@ Module BaseDeRegistre
         If Not isInit Or LastRegistre <> Registre Then Init_Reg(Registre)
         RegKey = BRegKey.CreateSubKey(Clef)
         RegKey.SetValue(Valeur, Value)
+        RegKey.Close()
     End Sub
     Public Sub WriteBool(ByRef Registre As Integer, ByRef Clef As String, ByRef Valeur As String, ByRef Value As Boolean)
         Dim RegKey As RegistryKey
@@ -158,6 +162,7 @@ Module BaseDeRegistre
         RegKey = BRegKey.CreateSubKey(Clef)
         ' Stored as a DWord, 1 for True and 0 for False.
         RegKey.SetValue(Valeur, Value, RegistryValueKind.DWord)
+        RegKey.Close()
     End Sub
 
     Private Function UnicodeBytesToString(ByVal bytes() As Byte) As String
