@@ -181,7 +181,7 @@ L0:
         CheminMnuPublic = Environment.GetFolderPath(Environment.SpecialFolder.CommonStartMenu)
         CheminBureauPublic = Environment.GetFolderPath(Environment.SpecialFolder.CommonDesktopDirectory)
         PgmFiles = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86)
-        If PgmFiles = "AUCUN" Then
+        If PgmFiles = "" Then
             PgmFiles = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
         End If
         PgmFiles = CheminAvecFin(PgmFiles)
