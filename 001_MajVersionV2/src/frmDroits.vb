@@ -88,8 +88,8 @@ Friend Class frmDroits
     Private Sub CmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdOK.Click
         ' Each call shows its own errors, so the second folder is still processed if the first
         ' fails.
-        AddDroitDossier(DirApplic, CurrentUser)
-        AddDroitDossier(DirMajVersion, CurrentUser)
+        AddDroitDossier(DirApplic, TxtUser.Text)
+        AddDroitDossier(DirMajVersion, TxtUser.Text)
         Me.Close()
     End Sub
 #End Region
