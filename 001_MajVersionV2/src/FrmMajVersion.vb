@@ -145,7 +145,7 @@ Friend Class FrmMajVersion
                     CmdSearch0.Enabled = False
                     CmdSearch1.Enabled = False
                 End If
-            Case Else : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\" & PrmExec.ToLower
+            Case Else : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\" & PrmExec.ToLower & "\"
         End Select
 
         Dim nomKeyReg As String
@@ -704,7 +704,7 @@ GestionErr:
 
             Next ListNode
 
-            If LstV.Items.Count > 1 Then
+            If LstV.Items.Count > 0 Then
                 LstV.Visible = True
                 sTexte = NbrSel & " modules à mettre à jour"
             Else
@@ -720,6 +720,7 @@ GestionErr:
             MajPanels()
             LectureEnCours = False
         Catch ex As Exception
+            LectureEnCours = False
             MsgBox("Erreur LectureFichier " & ex.Message())
         End Try
     End Sub
@@ -875,6 +876,9 @@ recherche:
         Dim Ok As Boolean = UnZip(ZipName, DirTemp)
 
         If Ok Then
+            NbrSel = 0
+            LenSel = 0
+            LstV.Items.Clear()
             LectureFichier(NameLstModule, True)
             Texte = "Exit Fin CmdLocal_Click"
             MessageLog(Texte)
@@ -976,6 +980,7 @@ GestionErr:
                 Else
                     NomModule = LstV.Items(I).Text
                     NomFichierFtp = LstV.Items(I).Text & ".zip"
+                    NomZip = ConvertName(NomModule) & ".zip"
                 End If
                 NewNode = True
                 Texte = "Mise à jour : " & NomModule & " par NomFtp : " & NomFichierFtp
@@ -1132,7 +1137,7 @@ GestionErr:
         End If
 
         Etape = 2
-        FileEspion = DirTemp & "Espion_" & Format(Now, "yyyyMMdd_hhmmss") & ".Log"
+        FileEspion = DirTemp & "Espion_" & Format(Now, "yyyyMMdd_HHmmss") & ".Log"
 
         Etape = 3
         Ouverture_fichier_Log(False)

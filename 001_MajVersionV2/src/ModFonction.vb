@@ -221,7 +221,7 @@ L0:
         Dim NomFichLogErr As String
         ' One file per second of the call: calls in the same second append to the same file, and
         ' later ones create a new file.
-        NomFichLogErr = RepErreurs & "Erreur_" & My.Application.Info.AssemblyName & Format(Now, "_yyMMdd_hhmmss") & ".Txt"
+        NomFichLogErr = RepErreurs & "Erreur_" & My.Application.Info.AssemblyName & Format(Now, "_yyMMdd_HHmmss") & ".Txt"
         FileOpen(FichErrLOG, NomFichLogErr, OpenMode.Append)
         ' N'efface pas le fichier : il peut être enrichie de lignes d'erreurs
         PrintLine(FichErrLOG, Msg)
