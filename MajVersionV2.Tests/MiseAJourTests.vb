@@ -96,7 +96,10 @@ Public Class MiseAJourTests
     Public Sub RechercheManuelleInstalleDepuisVersionZip()
         Using Reg As New Registre()
             Dim F As FrmMajVersion = PC(Reg, False, "2024-01-01")
-            Dim Pgm As String = CStr(Lire(F, "DirApplic")), DirTemp As String = CStr(Lire(F, "DirTemp"))
+            Dim Pgm As String = CStr(Lire(F, "DirApplic")), DirTemp As String = Dossier()
+            ' Job 12 : un autre dossier temporaire, choisi par un clic sur son libellé
+            F.LblDir1.Text = DirTemp
+            Appel(F, "LblDir_Click", F.LblDir1, EventArgs.Empty)
             Dim Local As String = Dossier(), Telecharge As String = Dossier()
             Publie(Local)
             ZipFile.CreateFromDirectory(Local, Telecharge & "version.zip")

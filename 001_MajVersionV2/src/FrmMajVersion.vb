@@ -1301,6 +1301,7 @@ GestionErr:
         End If
         DirApplic = CheminAvecFin(LblDir0.Text)
         DirTemp = CheminAvecFin(LblDir1.Text)
+        NameLstModule = DirTemp & "lstmajv2.xml"
         DataPath = CheminAvecFin(LblDir2.Text)
 
         Try
