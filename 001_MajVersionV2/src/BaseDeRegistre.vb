@@ -60,7 +60,7 @@ Module BaseDeRegistre
 
     Public Function ReadRegistre(ByRef Registre As Integer, ByRef Section As String, ByRef Clef As String, ByRef Defaut As String) As String
 
-        Dim RegKey As RegistryKey
+        Dim RegKey As RegistryKey = Nothing
 
         ' Called every time, not only when the root changes, because the root key is closed at the
         ' end of each read.
