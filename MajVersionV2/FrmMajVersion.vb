@@ -121,11 +121,11 @@ Friend Class FrmMajVersion
                 TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\ExpoPC\"
                 CmdMAJ0.Width = 441
                 MessageLog("Lecture parametre dossier DATA ExpoPC")
-                DataPath = BaseDeRegistre.ReadRegistre(&H80000001, "Software\ExpoPC4.6", "DossierDocuments", "AUCUN")
+                DataPath = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, "Software\ExpoPC4.6", "DossierDocuments", "AUCUN")
                 If DataPath = "AUCUN" Then
-                    DataPath = BaseDeRegistre.ReadRegistre(&H80000001, "Software\ExpoPC4.5", "DossierDocuments", "AUCUN")
+                    DataPath = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, "Software\ExpoPC4.5", "DossierDocuments", "AUCUN")
                     If DataPath = "AUCUN" Then
-                        DataPath = BaseDeRegistre.ReadRegistre(&H80000001, "Software\ExpoPC4", "DossierDocuments", "AUCUN")
+                        DataPath = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, "Software\ExpoPC4", "DossierDocuments", "AUCUN")
                     End If
                 End If
 
@@ -154,7 +154,7 @@ Friend Class FrmMajVersion
             nomKeyReg = "ProgramFilesDir (x86)"
         End If
 
-        DirApplic = BaseDeRegistre.ReadRegistre(&H80000002, "SOFTWARE\Microsoft\Windows\CurrentVersion", nomKeyReg, "C:\")
+        DirApplic = BaseDeRegistre.ReadRegistre(HKEY_LOCAL_MACHINE, "SOFTWARE\Microsoft\Windows\CurrentVersion", nomKeyReg, "C:\")
         DirApplic = CheminAvecFin(DirApplic) & IniFolder & "\"
 
         MessageLog("IniPara=" & PrmExec)
@@ -168,7 +168,7 @@ Friend Class FrmMajVersion
 
         If Not My.Computer.FileSystem.DirectoryExists(DirApplic) Then
             Dim DirTmp As String
-            DirTmp = BaseDeRegistre.ReadRegistre(&H80000001, ClefReg, "Dossier_" & PrmExec, "AUCUN")
+            DirTmp = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, ClefReg, "Dossier_" & PrmExec, "AUCUN")
             If Not My.Computer.FileSystem.DirectoryExists(DirTmp) Then
                 MsgBox("Dossier du programme n'existe pas" & vbCrLf & DirApplic)
                 LblDir0.Text = "Cliquez ici pour choisir le dossier du programme"
@@ -183,7 +183,7 @@ Friend Class FrmMajVersion
             If DataIni <> "AUCUN" Then
                 DataParag = LectureXmlAttribute(Xml_Node2, "Data2", "")
                 DataPrm = LectureXmlAttribute(Xml_Node2, "Data3", "")
-                Nom2Ini = BaseDeRegistre.ReadRegistre(&H80000001, "Software\Elletia\Evaluation", "CheminIni", "AUCUN")
+                Nom2Ini = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, "Software\Elletia\Evaluation", "CheminIni", "AUCUN")
                 If Nom2Ini <> "AUCUN" Then
                     Nom2Ini = CheminAvecFin(Nom2Ini) & DataIni
                 Else
@@ -215,11 +215,11 @@ Friend Class FrmMajVersion
 GestionErr:
         Reponse = GestionErr(Me.Name & ".ChargeParametre", "", True)
         Select Case Reponse
-            Case 3
+            Case vbAbort
                 End
-            Case 4
+            Case vbRetry
                 Resume
-            Case 5
+            Case vbIgnore
                 Resume Next
         End Select
 
@@ -340,11 +340,11 @@ GestionErr:
 GestionErr:
         Reponse = GestionErr(Me.Name & ".CopieFtp", "", True)
         Select Case Reponse
-            Case 3
+            Case vbAbort
                 End
-            Case 4
+            Case vbRetry
                 Resume
-            Case 5
+            Case vbIgnore
                 Resume Next
         End Select
 
@@ -509,7 +509,7 @@ GestionErr:
             On Error GoTo GestionErr
             Select Case UCase$(Fonction)
                 Case "$TEMP", "$DATA"
-                    BaseDeRegistre.WriteString(&H80000001, ClefReg, FileName, VerOriginal)     'HKEY_CURRENT_USER
+                    BaseDeRegistre.WriteString(HKEY_CURRENT_USER, ClefReg, FileName, VerOriginal)
                 Case "$EXECUTE"
                     NewNode = False
                     Texte = "Exécution de : " & DirDest & FileName
@@ -528,11 +528,11 @@ GestionErr:
 GestionErr:
         Reponse = GestionErr(Me.Name & ".CopieZip", "", True)
         Select Case Reponse
-            Case 3
+            Case vbAbort
                 End
-            Case 4
+            Case vbRetry
                 Resume
-            Case 5
+            Case vbIgnore
                 Resume Next
         End Select
 
@@ -635,14 +635,14 @@ GestionErr:
                     Dim NomIniS As String
                     If FonctionStr = "$DATA" Then
                         NomIniS = nomStr & "." & ExtStr
-                        VerOld = BaseDeRegistre.ReadRegistre(&H80000001, ClefReg, NomIniS, "")
+                        VerOld = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, ClefReg, NomIniS, "")
                     Else
                         If FileExists(DirPgm & nomStr.ToString & "." & ExtStr.ToString) Then
                             VerOld = My.Computer.FileSystem.GetFileInfo(DirPgm & nomStr & "." & ExtStr).LastWriteTimeUtc
                         Else
                             If FonctionStr = "$TEMP" Then
                                 NomIniS = nomStr & "." & ExtStr
-                                VerOld = BaseDeRegistre.ReadRegistre(&H80000001, ClefReg, NomIniS, "")
+                                VerOld = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, ClefReg, NomIniS, "")
                             Else
                                 VerOld = ""
                             End If
@@ -847,7 +847,7 @@ GestionErr:
 
         VersionFtp = False
         Reponse = MsgBox("Avez vous déja téléchargé le fichier de mise à jour (version.zip)", vbQuestion + vbYesNo, "Recherche manuelle")
-        If Reponse = 7 Then
+        If Reponse = vbNo Then
             Texte = "Enregistrez le fichier sur votre PC" & Constants.vbCrLf & "puis indiquez au programme l'emplacement que vous avez choisi"
             MsgBox(Texte)
             Process.Start(ZipLocal)
@@ -861,7 +861,7 @@ recherche:
             Texte = "Fichier version.zip n'existe pas dans le dossier " & Path
             MessageLog(Texte)
             Reponse = MsgBox("Fichier version.zip n'existe pas dans ce dossier" & Constants.vbCrLf & Path & Constants.vbCrLf & "Voulez vous choisir un autre dossier", vbQuestion + vbYesNo)
-            If Reponse = 7 Then
+            If Reponse = vbNo Then
                 Exit Sub
             End If
             GoTo recherche
@@ -894,11 +894,11 @@ recherche:
 GestionErr:
         Reponse = GestionErr(Me.Name & ".CmdLocal_Click", "", True)
         Select Case Reponse
-            Case 3
+            Case vbAbort
                 End
-            Case 4
+            Case vbRetry
                 Resume
-            Case 5
+            Case vbIgnore
                 Resume Next
         End Select
 
@@ -1007,7 +1007,7 @@ GestionErr:
                 System.Windows.Forms.Application.DoEvents()
             End If
         Next I
-        BaseDeRegistre.WriteString(&H80000001, ClefReg, "Dossier_" & PrmExec, CheminAvecFin(LblDir0.Text))
+        BaseDeRegistre.WriteString(HKEY_CURRENT_USER, ClefReg, "Dossier_" & PrmExec, CheminAvecFin(LblDir0.Text))
 
         NewNode = True
         Texte = "Fin procédure"
@@ -1023,11 +1023,11 @@ GestionErr:
 GestionErr:
         Reponse = GestionErr(Me.Name & ".CmdMAJ_Click", "", True)
         Select Case Reponse
-            Case 3
+            Case vbAbort
                 End
-            Case 4
+            Case vbRetry
                 Resume
-            Case 5
+            Case vbIgnore
                 Resume Next
         End Select
 
@@ -1045,7 +1045,7 @@ GestionErr:
                     "cliquez avec le bouton droit sur le raccourçi, et choisissez" & vbCrLf &
                     "Executer en tant qu'administrateur"
                 Reponse = MsgBox(Msg, vbQuestion + vbCritical + vbYesNo)
-                If Reponse = 7 Then
+                If Reponse = vbNo Then
                     Exit Sub
                 End If
             End If
@@ -1219,11 +1219,11 @@ GestionErr:
         Texte = "Etape=" & Etape
         Reponse = GestionErr(Me.Name & ".Form_Load", Texte, NewNode)
         Select Case Reponse
-            Case 3
+            Case vbAbort
                 End
-            Case 4
+            Case vbRetry
                 Resume
-            Case 5
+            Case vbIgnore
                 Resume Next
         End Select
 
@@ -1343,7 +1343,7 @@ GestionErr:
         Msg = "Indiquez au programme le dossier ou vous avez enregistré le fichier de configuration" & vbCrLf &
             "Voulez-vous continuer"
         Reponse = MsgBox(Msg, vbQuestion + vbYesNo)
-        If Reponse = 6 Then
+        If Reponse = vbYes Then
             SelDir = My.Computer.FileSystem.SpecialDirectories.MyDocuments
             PathXML = CheminAvecFin(RetourDir(SelDir, "Ou est le fichier de configuration"))
             If Len(PathXML) < 3 Then Exit Sub

@@ -50,15 +50,15 @@ L0:
             MessageLog(Mess)
             Resume Next
         End If
-        ' GestionErr answers: 3 leaves, 4 retries the failing statement, and 5 skips it. Any other
-        ' answer ends the sub.
+        ' GestionErr answers: Abort leaves, Retry runs the failing statement again, and Ignore skips
+        ' it. Any other answer ends the sub.
         Reponse = GestionErr(Me.Name & ".CreateShortcut", "", True)
         Select Case Reponse
-            Case 3 'Quitter
+            Case vbAbort 'Quitter
                 Exit Sub
-            Case 4 'Recommencer
+            Case vbRetry 'Recommencer
                 Resume
-            Case 5 'suivant
+            Case vbIgnore 'suivant
                 Resume Next
         End Select
     End Sub
@@ -97,11 +97,11 @@ L0:
 L0:
         Reponse = GestionErr(Me.Name & ".ListeMenu", "", True)
         Select Case Reponse
-            Case 3 'Quitter
+            Case vbAbort 'Quitter
                 Exit Sub
-            Case 4 'Recommencer
+            Case vbRetry 'Recommencer
                 Resume
-            Case 5 'suivant
+            Case vbIgnore 'suivant
                 Resume Next
         End Select
     End Sub
@@ -111,8 +111,8 @@ L0:
     End Sub
 
     Private Sub ChkTous_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkTous.CheckStateChanged
-        ' A CheckState of 1 is Checked, so the all-users start menu and desktop are used.
-        If ChkTous.CheckState = 1 Then
+        ' Checked: the all-users start menu and desktop are used.
+        If ChkTous.CheckState = CheckState.Checked Then
             CheminMenu = CheminMnuPublic
             CheminBureau = CheminBureauPublic
         Else
@@ -126,7 +126,7 @@ L0:
                 CmdMenu.Visible = True
             End If
         Else
-            CheminMenu = BaseDeRegistre.ReadRegistre(-2147483647, "SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\User Shell Folders", "Programs", "C:\WINDOWS\Menu Démarrer\Programmes")
+            CheminMenu = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, "SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\User Shell Folders", "Programs", "C:\WINDOWS\Menu Démarrer\Programmes")
             If DirExists(CheminMenu) Then
                 CheminExpo = CheminAvecFin(CheminMenu) & cntNom
                 ListeMenu(CheminAvecFin(CheminMenu))
@@ -162,11 +162,11 @@ L0:
 L0:
         Reponse = GestionErr(Me.Name & ".CmdMenu_Click", "", True)
         Select Case Reponse
-            Case 3 'Quitter
+            Case vbAbort 'Quitter
                 Exit Sub
-            Case 4 'Recommencer
+            Case vbRetry 'Recommencer
                 Resume
-            Case 5 'suivant
+            Case vbIgnore 'suivant
                 Resume Next
         End Select
     End Sub
@@ -213,7 +213,7 @@ L0:
             End If
         Next
 
-        NomChemin = BaseDeRegistre.ReadRegistre(-2147483646, "SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\MajVersionV2.exe",
+        NomChemin = BaseDeRegistre.ReadRegistre(HKEY_LOCAL_MACHINE, "SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\MajVersionV2.exe",
             "", "AUCUN")
         If NomChemin = "AUCUN" Then
             NomChemin = PgmFiles & "MajVersionV2\"
@@ -234,11 +234,11 @@ L0:
 L0:
         Reponse = GestionErr(Me.Name & ".Form_Load", "", True)
         Select Case Reponse
-            Case 3 'Quitter
+            Case vbAbort 'Quitter
                 Exit Sub
-            Case 4 'Recommencer
+            Case vbRetry 'Recommencer
                 Resume
-            Case 5 'suivant
+            Case vbIgnore 'suivant
                 Resume Next
         End Select
     End Sub
@@ -307,11 +307,11 @@ L0:
 L0:
         Reponse = GestionErr(Me.Name & ".CmdCrt_Click", "", True)
         Select Case Reponse
-            Case 3 'Quitter
+            Case vbAbort 'Quitter
                 Exit Sub
-            Case 4 'Recommencer
+            Case vbRetry 'Recommencer
                 Resume
-            Case 5 'suivant
+            Case vbIgnore 'suivant
                 Resume Next
         End Select
     End Sub

@@ -104,15 +104,14 @@ Module ModFonction
         Exit Function
 L0:
         Dim Rep As Int16
-        ' MsgBox returns 3 for Abort, 4 for Retry and 5 for Ignore. Abort leaves with the empty
-        ' result, Retry runs the failing line again and Ignore goes on with the next line; the two
-        ' functions below work the same way.
+        ' Abort leaves with the empty result, Retry runs the failing line again and Ignore goes on
+        ' with the next line; the two functions below work the same way.
         Rep = MsgBox(Err.Number & vbNewLine & Err.Description, vbAbortRetryIgnore + vbQuestion, "ModFonction.ExtraireChemin")
         Select Case Rep
-            Case 3
-            Case 4
+            Case vbAbort
+            Case vbRetry
                 Resume
-            Case 5
+            Case vbIgnore
                 Resume Next
         End Select
     End Function
@@ -137,10 +136,10 @@ L0:
         Dim Rep As Int16
         Rep = MsgBox(Err.Number & vbNewLine & Err.Description, vbAbortRetryIgnore + vbQuestion, "ModFonction.ExtraireExt")
         Select Case Rep
-            Case 3
-            Case 4
+            Case vbAbort
+            Case vbRetry
                 Resume
-            Case 5
+            Case vbIgnore
                 Resume Next
         End Select
     End Function
@@ -160,10 +159,10 @@ L0:
         Dim Rep As Int16
         Rep = MsgBox(Err.Number & vbNewLine & Err.Description, vbAbortRetryIgnore + vbQuestion, "ModFonction.ExtraireNomFile")
         Select Case Rep
-            Case 3
-            Case 4
+            Case vbAbort
+            Case vbRetry
                 Resume
-            Case 5
+            Case vbIgnore
                 Resume Next
         End Select
     End Function
