@@ -64,8 +64,7 @@ Friend Class FrmMajVersion
             Next
             Trv1.Visible = True
         Catch ex As Exception
-            Dim Msgerr As String = "AddLog Erreur : " & ex.Message()
-            MessageLog(Msgerr)
+            MessageLog("AddLog Erreur : " & ex.Message())
         End Try
     End Sub
 
@@ -79,8 +78,7 @@ Friend Class FrmMajVersion
                 Return False
             End If
         Catch ex As Exception
-            Dim ErrMsg As String = "ChargeNoeux" & ex.Message()
-            MessageLog(ErrMsg)
+            MessageLog("ChargeNoeux" & ex.Message())
             Return False
         End Try
     End Function
@@ -132,12 +130,10 @@ Friend Class FrmMajVersion
                 MessageLog("DataPath=" & DataPath)
                 LblTitre2.Visible = True
                 LblDir2.Visible = True
-                Dim ErrMsg As String
                 If DirExists(DataPath) Then
                     LblDir2.Text = DataPath
                 Else
-                    ErrMsg = "Dossier n existe pas DataPath"
-                    MessageLog(ErrMsg)
+                    MessageLog("Dossier n existe pas DataPath")
                     LblDir2.Text = "Pour aller plus loin, Choisir un dossier ICI (double-click)"
                     LblDir2.ForeColor = Color.Red
                     DataPath = ""
@@ -280,19 +276,13 @@ GestionErr:
         Dim NomFichierFtp As String
         CopieFtp = False
 
-        Dim NewNode As Boolean = True
-        Dim Texte As String
-
-        Texte = "CopieFtp : FileName=" & FileName & " Fonction=" & Fonction & " IndexTest=" & IndexTest
-        AddLog(NewNode, Texte, False)
+        AddLog(True, "CopieFtp : FileName=" & FileName & " Fonction=" & Fonction & " IndexTest=" & IndexTest)
 
         NomFichierFtp = ConvertName(FileName) & ".zip"
         If My.Computer.FileSystem.FileExists(DirTemp & NomFichierFtp) Then
             Kill(DirTemp & NomFichierFtp)
             If Err.Number = 0 Then
-                NewNode = False
-                Texte = "Suppression fichier " & DirTemp & NomFichierFtp
-                AddLog(NewNode, Texte, False)
+                AddLog(False, "Suppression fichier " & DirTemp & NomFichierFtp)
             End If
         End If
 
@@ -305,19 +295,13 @@ GestionErr:
                 UrlFtp = prmUrl & IniSrvFolder & NomFtp.ToLower
             End If
 
-            NewNode = False
-            Texte = "Debut Copie FTP " & UrlFtp
-            AddLog(NewNode, Texte, False)
+            AddLog(False, "Debut Copie FTP " & UrlFtp)
             If Not SDownload(UrlFtp, DirTemp & NomFichierFtp, prmLogin, prmMP, prmSftp, host, portNumber, sshHostKeyFingerprint) Then
-                NewNode = True
-                Texte = "Opération de copie " & NomFtp & " Erreur : " & FTPMessage
-                AddLog(NewNode, Texte, False)
+                AddLog(True, "Opération de copie " & NomFtp & " Erreur : " & FTPMessage)
                 Exit Function
             End If
         Else
-            NewNode = False
-            Texte = "Debut Copie PC " & NomFichierFtp
-            AddLog(NewNode, Texte, False)
+            AddLog(False, "Debut Copie PC " & NomFichierFtp)
             If Fonction = "$DIRPGM" Or Fonction = "$SYSTEM" Then
                 FileCopy(TestVSrvFolder & NomFichierFtp, DirTemp & NomFichierFtp)
             Else
@@ -328,9 +312,7 @@ GestionErr:
         If FileExists(DirTemp & NomFichierFtp) Then
             CopieZip(FileName, Fonction, VerOriginal, NomFichierFtp, CpyDirect)
         Else
-            NewNode = False
-            Texte = "Fichier n'existe pas : " & DirTemp & NomFichierFtp
-            AddLog(NewNode, Texte, False)
+            AddLog(False, "Fichier n'existe pas : " & DirTemp & NomFichierFtp)
             Exit Function
         End If
 
@@ -351,62 +333,43 @@ GestionErr:
     End Function
 
     Private Function CopieLstMaj(NomFichierFtp As String, UrlFtp As String, BreakMessage As Boolean) As Boolean
-        Dim NomFichierLocal As String
-        Dim NewNode As Boolean = True
-        Dim Texte As String
-        Texte = "---Debut procédure---"
-        AddLog(NewNode, Texte, False)
+        AddLog(True, "---Debut procédure---")
 
-        NomFichierLocal = NomFichierFtp
-        NewNode = True
-        Texte = "Debut Copie Liste modules avec : " & UrlFtp.ToLower()
-        AddLog(NewNode, Texte, False)
+        AddLog(True, "Debut Copie Liste modules avec : " & UrlFtp.ToLower())
 
         Try
             If My.Computer.FileSystem.FileExists(NomFichierFtp) Then
-                Texte = "Suppression avant download : " & NomFichierFtp
-                MessageLog(Texte)
+                MessageLog("Suppression avant download : " & NomFichierFtp)
                 Kill(NomFichierFtp)
             End If
         Catch ex As Exception
-            Texte = "KillFile Erreur : " & ex.Message()
-            MessageLog(Texte)
+            MessageLog("KillFile Erreur : " & ex.Message())
         End Try
 
         Try
             If Not SDownload(UrlFtp.ToLower, NomFichierFtp, prmLogin, prmMP, prmSftp, host, portNumber, sshHostKeyFingerprint) Then
-                NewNode = True
-                Texte = "Opération de copie " & UrlFtp.ToLower & " " & FTPMessage
-                AddLog(NewNode, Texte, False)
+                AddLog(True, "Opération de copie " & UrlFtp.ToLower & " " & FTPMessage)
                 MsgBox(FTPMessage & vbCrLf & UrlFtp.ToLower)
                 CopieLstMaj = False
                 Exit Function
             End If
         Catch ex As Exception
-            NewNode = False
-            Texte = "Erreur SDownload : " & ex.Message()
-            AddLog(NewNode, Texte, False)
+            AddLog(False, "Erreur SDownload : " & ex.Message())
         End Try
 
         If My.Computer.FileSystem.FileExists(NomFichierFtp) Then
             LectureFichier(NomFichierFtp, BreakMessage)
             CopieLstMaj = True
             If Not ChkDelete.Checked Then
-                NewNode = False
-                Texte = "Supprime aprés lecture " & NomFichierFtp
-                AddLog(NewNode, Texte, False)
+                AddLog(False, "Supprime aprés lecture " & NomFichierFtp)
                 Try
                     Kill(NomFichierFtp)
                 Catch ex As Exception
-                    NewNode = False
-                    Texte = "Erreur " & ex.Message
-                    AddLog(NewNode, Texte, False)
+                    AddLog(False, "Erreur " & ex.Message)
                 End Try
             End If
         Else
-            NewNode = False
-            Texte = "Fichier NomFichierFtp non trouvé"
-            AddLog(NewNode, Texte, False)
+            AddLog(False, "Fichier NomFichierFtp non trouvé")
         End If
 
     End Function
@@ -416,20 +379,13 @@ GestionErr:
 
         Dim FileNameNew As String
         Dim NewName As String
-        Dim AA As Double
         Dim DirDest As String
-        Dim Texte As String
-        Dim NewNode As Boolean
 
 
-        NewNode = False
-        Texte = "Extraction " & FileName
-        AddLog(NewNode, Texte, False)
+        AddLog(False, "Extraction " & FileName)
 
         If CpyDirect = "0" Then
-            NewNode = True
-            Texte = "ATTENTION mise à jour du programme " & FileName
-            AddLog(NewNode, Texte, False)
+            AddLog(True, "ATTENTION mise à jour du programme " & FileName)
             LanceMajVersion = True
             DirDest = DirTemp
             Fonction = ""
@@ -443,54 +399,39 @@ GestionErr:
                 Case "$DATA" : DirDest = DataPath
                 Case "" : DirDest = DirApplic
                 Case Else
-                    NewNode = True
-                    Texte = "Fonction non prévu : " & Fonction
-                    AddLog(NewNode, Texte, False)
+                    AddLog(True, "Fonction non prévu : " & Fonction)
                     Exit Sub
             End Select
         End If
 
-        NewNode = False
-        Texte = "DirDest=" & DirDest
-        AddLog(NewNode, Texte, False)
+        AddLog(False, "DirDest=" & DirDest)
 
         If UnZip(DirTemp & NomZip, DirDest) Then
-            NewNode = False
-            Texte = "Fichier copié vers " & DirDest
-            AddLog(NewNode, Texte, False)
+            AddLog(False, "Fichier copié vers " & DirDest)
             On Error Resume Next
             If CpyDirect = "0" Then
                 FileNameNew = DirMajVersion & FileName & ".new"
                 If FileExists(FileNameNew) Then
-                    Texte = "Supprime fichier existant : " & FileNameNew
-                    MessageLog(Texte)
+                    MessageLog("Supprime fichier existant : " & FileNameNew)
                     Kill(FileNameNew)
                     If Err.Number = 0 Then
-                        Texte = "Suppression réussi"
-                        MessageLog(Texte)
+                        MessageLog("Suppression réussi")
                     Else
-                        Texte = "Erreur suppression " & Err.Number & " " & Err.Description
-                        MessageLog(Texte)
+                        MessageLog("Erreur suppression " & Err.Number & " " & Err.Description)
                     End If
                 End If
 
                 NewName = FileName & ".new"
-                NewNode = False
-                Texte = "Renome " & DirTemp & FileName & " en " & NewName
-                AddLog(NewNode, Texte, False)
+                AddLog(False, "Renome " & DirTemp & FileName & " en " & NewName)
                 My.Computer.FileSystem.RenameFile(DirTemp & FileName, NewName)
                 If Err.Number <> 0 Then
-                    Texte = "Erreur Renomage " & Err.Number & " " & Err.Description
-                    MessageLog(Texte)
+                    MessageLog("Erreur Renomage " & Err.Number & " " & Err.Description)
                 End If
 
-                NewNode = False
-                Texte = "Move " & DirTemp & FileName & ".new en " & DirMajVersion & FileName & ".new"
-                AddLog(NewNode, Texte, False)
+                AddLog(False, "Move " & DirTemp & FileName & ".new en " & DirMajVersion & FileName & ".new")
                 My.Computer.FileSystem.MoveFile(DirTemp & FileName & ".new", DirMajVersion & FileName & ".new")
                 If Err.Number <> 0 Then
-                    Texte = "Erreur Move " & Err.Number & " " & Err.Description
-                    MessageLog(Texte)
+                    MessageLog("Erreur Move " & Err.Number & " " & Err.Description)
                 End If
 
             End If
@@ -498,11 +439,9 @@ GestionErr:
             If Not ChkDelete.Checked Then
                 Kill(DirTemp & NomZip)
                 If Err.Number = 0 Then
-                    Texte = "Suppression fichier " & DirTemp & NomZip
-                    MessageLog(Texte)
+                    MessageLog("Suppression fichier " & DirTemp & NomZip)
                 Else
-                    Texte = "Erreur suppression " & DirTemp & NomZip & " Erreur : " & Err.Number & " " & Err.Description
-                    MessageLog(Texte)
+                    MessageLog("Erreur suppression " & DirTemp & NomZip & " Erreur : " & Err.Number & " " & Err.Description)
                 End If
             End If
 
@@ -511,15 +450,11 @@ GestionErr:
                 Case "$TEMP", "$DATA"
                     BaseDeRegistre.WriteString(HKEY_CURRENT_USER, ClefReg, FileName, VerOriginal)
                 Case "$EXECUTE"
-                    NewNode = False
-                    Texte = "Exécution de : " & DirDest & FileName
-                    AddLog(NewNode, Texte, False)
-                    AA = Shell("""" & DirDest & FileName & """", AppWinStyle.NormalFocus)
+                    AddLog(False, "Exécution de : " & DirDest & FileName)
+                    Shell("""" & DirDest & FileName & """", AppWinStyle.NormalFocus)
             End Select
         Else
-            NewNode = False
-            Texte = "Extraction impossible fichier " & NomZip & MsgErreur
-            AddLog(NewNode, Texte, True)
+            AddLog(False, "Extraction impossible fichier " & NomZip & MsgErreur, True)
         End If
 
         System.Windows.Forms.Application.DoEvents()
@@ -551,26 +486,20 @@ GestionErr:
     ' Lire le fichier issu du serveur
     Private Sub LectureFichier(NomFileLstMaj As String, BreakMessage As Boolean)
         Dim sTexte As String
-        Dim stTest As String = ""
 
         ' CpyDirect a 1 permet d'identifier les fichier devant toujours etre copié deirectement
 
         Try
             LectureEnCours = True
 
-            Dim Pgm As String
             Dim VerNew As String
             Dim VerOld As String
             Dim DirPgm As String
-            Dim NewNode As Boolean
-            Dim Texte As String
 
 
             DirPgm = DirApplic
 
-            NewNode = False
-            Texte = "Ouvre " & NomFileLstMaj
-            AddLog(NewNode, Texte, False)
+            AddLog(False, "Ouvre " & NomFileLstMaj)
 
             Dim Xml_doc As Xml.XmlDocument
             Xml_doc = New Xml.XmlDocument()
@@ -615,21 +544,19 @@ GestionErr:
 
                 If UCase$(ExtStr) = "EXE" Or UCase$(ExtStr) = "DLL" Then
                     If FileExists(DirPgm & nomStr & "." & ExtStr) Then
-                        stTest = DirPgm & nomStr & "." & ExtStr
-                        VerOld = VersionPgm(stTest)
+                        VerOld = VersionPgm(DirPgm & nomStr & "." & ExtStr)
                     Else
                         VerOld = "0.0.0.0"
-                        stTest = "Fichier n'existe pas : " & DirPgm & nomStr & "." & ExtStr
-                        MessageLog(stTest)
+                        MessageLog("Fichier n'existe pas : " & DirPgm & nomStr & "." & ExtStr)
                     End If
 
                     VerNew = VerStr
                     If CompareVersion(VerNew, VerOld) Then
                         sTexte = ">"
-                        NewNode = False : stTest = "Version <> " & nomStr & "." & ExtStr & " " & VerOld : AddLog(NewNode, stTest)
+                        AddLog(False, "Version <> " & nomStr & "." & ExtStr & " " & VerOld)
                     Else
                         sTexte = "<= "
-                        NewNode = False : stTest = nomStr & "." & ExtStr & " Version identique = " & VerStr : AddLog(NewNode, stTest)
+                        AddLog(False, nomStr & "." & ExtStr & " Version identique = " & VerStr)
                     End If
                 Else
                     Dim NomIniS As String
@@ -666,14 +593,14 @@ GestionErr:
                     NbdJour = DateDiff(DateInterval.Day, DateOld, DateNew)
                     If NbdJour = 0 Then
                         sTexte = "= "
-                        NewNode = False : stTest = nomStr & " Version identique = " & DateNew : AddLog(NewNode, stTest)
+                        AddLog(False, nomStr & " Version identique = " & DateNew)
                     Else
                         If NbdJour > 0 Then
                             sTexte = ">"
-                            NewNode = False : stTest = "Version > " & nomStr & "." & ExtStr & " " & DateNew & " > " & DateOld & " Nbr Jour=" & NbdJour : AddLog(NewNode, stTest)
+                            AddLog(False, "Version > " & nomStr & "." & ExtStr & " " & DateNew & " > " & DateOld & " Nbr Jour=" & NbdJour)
                         Else
                             sTexte = "<"
-                            NewNode = False : stTest = "Version < " & nomStr & "." & ExtStr & " " & DateNew & " < " & DateOld & " Nbr Jour=" & NbdJour : AddLog(NewNode, stTest)
+                            AddLog(False, "Version < " & nomStr & "." & ExtStr & " " & DateNew & " < " & DateOld & " Nbr Jour=" & NbdJour)
                         End If
                     End If
                 End If
@@ -714,9 +641,7 @@ GestionErr:
             If BreakMessage Then
                 MsgBox(sTexte)
             End If
-            NewNode = False
-            Texte = "Fin lecture " & sTexte
-            AddLog(NewNode, Texte, False)
+            AddLog(False, "Fin lecture " & sTexte)
             MajPanels()
             LectureEnCours = False
         Catch ex As Exception
@@ -730,12 +655,10 @@ GestionErr:
         Dim ValAttribute As String
         Try
             ValAttribute = PrmXmlNode.Attributes(NomAttribut).InnerText
-            Dim Msg As String = NomAttribut & " =" & ValAttribute
-            MessageLog(Msg)
+            MessageLog(NomAttribut & " =" & ValAttribute)
         Catch ex As Exception
             ValAttribute = ValDefaut
-            Dim ErrMsg As String = "LectureXmlAttribute " & NomAttribut & " non trouvé de " & PrmXmlNode.Name
-            MessageLog(ErrMsg)
+            MessageLog("LectureXmlAttribute " & NomAttribut & " non trouvé de " & PrmXmlNode.Name)
         End Try
         Return ValAttribute
     End Function
@@ -784,33 +707,22 @@ GestionErr:
         Dim ZLibMajV As String
         Dim ZLibSystem As String
 
-        Dim NewNode As Boolean
-        Dim Texte As String
-
         Try
             ZLibMajV = DirMajVersion & "ZLib.Dll"
             ZLibSystem = DirSystem & "ZLib.Dll"
 
             If Not FileExists(ZLibSystem) Then
                 If FileExists(ZLibMajV) Then
-                    NewNode = False
-                    Texte = "TestEtCopieZLib Copie " & ZLibMajV & " vers " & ZLibSystem
-                    AddLog(NewNode, Texte)
+                    AddLog(False, "TestEtCopieZLib Copie " & ZLibMajV & " vers " & ZLibSystem)
                     FileCopy(ZLibMajV, ZLibSystem)
                 Else
-                    NewNode = False
-                    Texte = "TestEtCopieZLib Source n'existe pas " & ZLibMajV
-                    AddLog(NewNode, Texte)
+                    AddLog(False, "TestEtCopieZLib Source n'existe pas " & ZLibMajV)
                 End If
             Else
-                NewNode = False
-                Texte = "TestEtCopieZLib Cible existe déja " & ZLibSystem
-                AddLog(NewNode, Texte)
+                AddLog(False, "TestEtCopieZLib Cible existe déja " & ZLibSystem)
             End If
         Catch ex As Exception
-            NewNode = False
-            Texte = "TestEtCopieZLib Erreur : " & ex.Message
-            AddLog(NewNode, Texte)
+            AddLog(False, "TestEtCopieZLib Erreur : " & ex.Message)
         End Try
     End Sub
 
@@ -827,16 +739,13 @@ GestionErr:
 
         Catch ex As Exception
             VersionPgm = "0.0.0.0"
-            Dim msgerr As String = "Erreur VersionPgm = " & ex.Message()
-            MessageLog(msgerr)
+            MessageLog("Erreur VersionPgm = " & ex.Message())
         End Try
     End Function
 
     Private Sub CmdLocal_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdLocal.Click
         Dim ZipName As String
         Dim Path As String
-        Dim NewNode As Boolean
-        Dim Texte As String
 
         On Error GoTo GestionErr
 
@@ -848,8 +757,7 @@ GestionErr:
         VersionFtp = False
         Reponse = MsgBox("Avez vous déja téléchargé le fichier de mise à jour (version.zip)", vbQuestion + vbYesNo, "Recherche manuelle")
         If Reponse = vbNo Then
-            Texte = "Enregistrez le fichier sur votre PC" & Constants.vbCrLf & "puis indiquez au programme l'emplacement que vous avez choisi"
-            MsgBox(Texte)
+            MsgBox("Enregistrez le fichier sur votre PC" & Constants.vbCrLf & "puis indiquez au programme l'emplacement que vous avez choisi")
             Process.Start(ZipLocal)
         End If
 
@@ -858,8 +766,7 @@ recherche:
         If Len(Path) < 3 Then Exit Sub
         ZipName = Path & "version.zip"
         If Not FileExists(ZipName) Then
-            Texte = "Fichier version.zip n'existe pas dans le dossier " & Path
-            MessageLog(Texte)
+            MessageLog("Fichier version.zip n'existe pas dans le dossier " & Path)
             Reponse = MsgBox("Fichier version.zip n'existe pas dans ce dossier" & Constants.vbCrLf & Path & Constants.vbCrLf & "Voulez vous choisir un autre dossier", vbQuestion + vbYesNo)
             If Reponse = vbNo Then
                 Exit Sub
@@ -868,11 +775,8 @@ recherche:
         End If
 
         Cursor.Current = Cursors.WaitCursor
-        NewNode = True
-        Texte = "---Debut procédure---"
-        AddLog(NewNode, Texte, False)
-        Texte = "Decompresse " & Path & "version.zip"
-        MessageLog(Texte)
+        AddLog(True, "---Debut procédure---")
+        MessageLog("Decompresse " & Path & "version.zip")
         Dim Ok As Boolean = UnZip(ZipName, DirTemp)
 
         If Ok Then
@@ -880,8 +784,7 @@ recherche:
             LenSel = 0
             LstV.Items.Clear()
             LectureFichier(NameLstModule, True)
-            Texte = "Exit Fin CmdLocal_Click"
-            MessageLog(Texte)
+            MessageLog("Exit Fin CmdLocal_Click")
         End If
 
         CmdSearch0.Enabled = False
@@ -906,7 +809,6 @@ GestionErr:
 
     Private Sub CmdLog_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdLog.Click
         Dim PgmId As Double
-        Dim Texte As String
 
         Try
             FileClose(Num_File_Log)
@@ -916,8 +818,7 @@ GestionErr:
             End If
             ModGestionErr.Ouverture_fichier_Log(True)
         Catch ex As Exception
-            Texte = "Erreur :" & ex.Message
-            MsgBox(Texte)
+            MsgBox("Erreur :" & ex.Message)
         End Try
 
     End Sub
@@ -927,7 +828,6 @@ GestionErr:
         IndexTest = eventSender.tag
         Dim I As Short
         Dim NomModule As String
-        Dim NomFichier As String
         Dim NomFichierFtp As String
         Dim NomZip As String
         Dim SizeTotal As Integer
@@ -935,10 +835,7 @@ GestionErr:
         Dim Pourcent As Short
         Dim NbrDllSel As Short
         Dim CpyDirect As String
-        Dim NewNode As Boolean
-        Dim Texte As String
 
-        Texte = ""
         On Error GoTo GestionErr
         Cursor.Current = Cursors.WaitCursor
 
@@ -982,9 +879,7 @@ GestionErr:
                     NomFichierFtp = LstV.Items(I).Text & ".zip"
                     NomZip = ConvertName(NomModule) & ".zip"
                 End If
-                NewNode = True
-                Texte = "Mise à jour : " & NomModule & " par NomFtp : " & NomFichierFtp
-                AddLog(NewNode, Texte)
+                AddLog(True, "Mise à jour : " & NomModule & " par NomFtp : " & NomFichierFtp)
                 CpyDirect = LstV.Items(I).SubItems(8).Text
 
                 If VersionFtp Then
@@ -1009,9 +904,7 @@ GestionErr:
         Next I
         BaseDeRegistre.WriteString(HKEY_CURRENT_USER, ClefReg, "Dossier_" & PrmExec, CheminAvecFin(LblDir0.Text))
 
-        NewNode = True
-        Texte = "Fin procédure"
-        AddLog(NewNode, Texte)
+        AddLog(True, "Fin procédure")
 
         Gag.Visible = False
         CmdMAJ0.Enabled = False
@@ -1102,14 +995,11 @@ GestionErr:
         Trv1.Nodes(0).Expand()
         Cursor.Current = Cursors.Default
 
-        Dim Texte As String = "Exit Fin CmdSearch_Click"
-        MessageLog(Texte)
+        MessageLog("Exit Fin CmdSearch_Click")
     End Sub
 
     Private Sub FrmMajVersion_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim Etape As Short
-        Dim NewNode As Boolean
-        Dim Texte As String
 
         On Error GoTo GestionErr
 
@@ -1215,9 +1105,7 @@ GestionErr:
         Exit Sub
 
 GestionErr:
-        NewNode = True
-        Texte = "Etape=" & Etape
-        Reponse = GestionErr(Me.Name & ".Form_Load", Texte, NewNode)
+        Reponse = GestionErr(Me.Name & ".Form_Load", "Etape=" & Etape, True)
         Select Case Reponse
             Case vbAbort
                 End
@@ -1230,23 +1118,19 @@ GestionErr:
     End Sub
 
     Private Sub FrmMajVersion_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Dim PgmId As Double
         Dim CmdLine As String
-        Dim NewNode As Boolean
-        Dim Texte As String
         Try
             Me.Hide()
             If LanceMajVersion Then
                 CmdLine = """" & DirMajVersion & "MajVersionV2_2.Exe"" """ & DirMajVersion & """"
-                NewNode = True : Texte = "Appel " & CmdLine : AddLog(NewNode, Texte)
-                PgmId = Shell(CmdLine, vbHide)
+                AddLog(True, "Appel " & CmdLine)
+                Shell(CmdLine, vbHide)
             End If
 
-            NewNode = True : Texte = "Fermeture programme" : AddLog(NewNode, Texte)
+            AddLog(True, "Fermeture programme")
 
         Catch ex As Exception
-            Texte = "FrmMajVersion_FormClosed Erreur : " & ex.Message()
-            MessageLog(Texte)
+            MessageLog("FrmMajVersion_FormClosed Erreur : " & ex.Message())
         End Try
 
     End Sub
@@ -1256,7 +1140,6 @@ GestionErr:
         Index = eventSender.tag
         Dim NomRep As String = ""
         Dim CheminActuel As String = ""
-        Dim Texte As String
 
         If MajFaite Then
             MsgBox("Modification dossier impossible aprés mise à jour")
@@ -1293,9 +1176,9 @@ GestionErr:
                 CmdSearch1.Enabled = True
             End If
             Select Case Index
-                Case 0 : Texte = "Change " & LblTitre0.Text & "=" & LblDir0.Text : MessageLog(Texte)
-                Case 1 : Texte = "Change " & LblTitre1.Text & "=" & LblDir1.Text : MessageLog(Texte)
-                Case 2 : Texte = "Change " & LblTitre2.Text & "=" & LblDir2.Text : MessageLog(Texte)
+                Case 0 : MessageLog("Change " & LblTitre0.Text & "=" & LblDir0.Text)
+                Case 1 : MessageLog("Change " & LblTitre1.Text & "=" & LblDir1.Text)
+                Case 2 : MessageLog("Change " & LblTitre2.Text & "=" & LblDir2.Text)
             End Select
 
         End If
@@ -1350,8 +1233,7 @@ GestionErr:
             NewFile = PathXML & "MajVersionIni2.XML"
             OutFile = DirMajVersion & "MajVersionIni2.XML"
             If FileExists(NewFile) Then
-                Msg = "CmdConfig_Click Copie " & NewFile & " vers " & OutFile
-                MessageLog(Msg)
+                MessageLog("CmdConfig_Click Copie " & NewFile & " vers " & OutFile)
                 FileCopy(NewFile, OutFile)
             Else
                 MsgBox("Fichier n'esxiste pas dans cet emplacement" & vbCrLf & NewFile)
