@@ -83,14 +83,12 @@ Module ModZip
     ''' </summary>
     Public Function Un_ZipKIll(ByVal FileName As String) As Boolean
 
-        Dim Msg As String
         Try
             Kill(FileName)
             Un_ZipKIll = True
         Catch ex As Exception
             Un_ZipKIll = False
-            Msg = "Erreur Suppression"
-            Call AddXmlMsg(Msg)
+            AddXmlMsg("Erreur Suppression")
         End Try
 
     End Function
@@ -116,17 +114,14 @@ Module ModZip
                     ' deleted first, and only paths that stay inside DirDest. A failed delete is
                     ' only logged, and the extraction then fails on that file.
                     If CheminDansDossier(DirDest & entry.FullName, DirDest) AndAlso My.Computer.FileSystem.FileExists(DirDest & entry.FullName) Then
-                        Msg = "Suppression avant extraction " & DirDest & entry.FullName
-                        Call AddXmlMsg(Msg)
+                        AddXmlMsg("Suppression avant extraction " & DirDest & entry.FullName)
                         Un_ZipKIll(DirDest & entry.FullName)
                     End If
                 Next
-                Msg = "Extraction vers " & DirDest
-                Call AddXmlMsg(Msg)
+                AddXmlMsg("Extraction vers " & DirDest)
                 archive.ExtractToDirectory(DirDest)
                 For Each entry As ZipArchiveEntry In archive.Entries
-                    Msg = "Fichier décompressé " & DirDest & entry.FullName
-                    Call AddXmlMsg(Msg)
+                    AddXmlMsg("Fichier décompressé " & DirDest & entry.FullName)
                 Next
             End Using
 
@@ -161,7 +156,6 @@ Module ModZip
     Public Function ZipListeFichier(ByVal ListeFichier As String, ByVal NomZip As String) As Boolean
 
         Dim IsCreate As Boolean = False
-        Dim Msg As String
         Dim Rep As String
         Dim Ligne As String
         Dim TabNomFile() As String
@@ -172,8 +166,7 @@ Module ModZip
                 Dim A As ModFonction.Structure_Nom_Fichier
                 If My.Computer.FileSystem.FileExists(Ligne) Then
                     A = ModFonction.TableauNom(Ligne)
-                    Msg = "Zip fichier " & Ligne
-                    MessageLog(Msg)
+                    MessageLog("Zip fichier " & Ligne)
                     Try
                         ' The first file creates the archive and later ones are added to it. If
                         ' zipping in place fails, the file is zipped from a copy in the temp
@@ -186,13 +179,11 @@ Module ModZip
                             ' CopyFile without overwrite throws when the target exists, so a copy
                             ' left from an earlier run is removed first.
                             If My.Computer.FileSystem.FileExists(System.IO.Path.Combine(Rep, A.NomFile)) Then
-                                Msg = "Supprime copie temporaire " & System.IO.Path.Combine(Rep, A.NomFile)
-                                MessageLog(Msg)
+                                MessageLog("Supprime copie temporaire " & System.IO.Path.Combine(Rep, A.NomFile))
                                 Kill(System.IO.Path.Combine(Rep, A.NomFile))
                             End If
 
-                            Msg = "Copie fichier vers " & System.IO.Path.Combine(Rep, A.NomFile)
-                            MessageLog(Msg)
+                            MessageLog("Copie fichier vers " & System.IO.Path.Combine(Rep, A.NomFile))
                             Try
                                 My.Computer.FileSystem.CopyFile(System.IO.Path.Combine(A.Dossier, A.NomFile), System.IO.Path.Combine(Rep, A.NomFile))
                             Catch ex As Exception
@@ -208,12 +199,10 @@ Module ModZip
                                 ' A failed delete of the copy is only logged, since the file is
                                 ' already in the archive.
                                 Try
-                                    Msg = "Suppression fichier temporaire"
-                                    MessageLog(Msg)
+                                    MessageLog("Suppression fichier temporaire")
                                     Kill(System.IO.Path.Combine(Rep, A.NomFile))
                                 Catch ex As Exception
-                                    Msg = "Erreur Suppression fichier temporaire " & ex.Message
-                                    MessageLog(Msg)
+                                    MessageLog("Erreur Suppression fichier temporaire " & ex.Message)
                                 End Try
 
                             End If
@@ -225,8 +214,7 @@ Module ModZip
                         Exit For
                     End Try
                 Else
-                    Msg = "ZipListeFichier Fichier n'existe pas " & Ligne
-                    MessageLog(Msg)
+                    MessageLog("ZipListeFichier Fichier n'existe pas " & Ligne)
                 End If
 
             End If
@@ -239,7 +227,6 @@ Module ModZip
         ' The entry gets the bare file name, so folders are not kept, and adding the same name
         ' twice gives two entries rather than a replacement.
         Dim FichierXmlZip As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\"
-        Dim Msg As String
         Dim Option_Zip As Integer
         Try
             If SaveNomZip <> NomZip Then
@@ -250,23 +237,20 @@ Module ModZip
             If AjoutDansZIP = True Then
                 Option_Zip = IO.Compression.ZipArchiveMode.Update
             Else
-                Msg = "Création fichier ZIP " & NomZip
-                Call AddXmlMsg(Msg)
+                AddXmlMsg("Création fichier ZIP " & NomZip)
                 Option_Zip = IO.Compression.ZipArchiveMode.Create
 
                 ' Create mode throws if the file already exists, so the old archive is deleted
                 ' first.
                 If My.Computer.FileSystem.FileExists(NomZip) Then
-                    Msg = "Suppression avant extraction " & NomZip
-                    Call AddXmlMsg(Msg)
+                    AddXmlMsg("Suppression avant extraction " & NomZip)
                     My.Computer.FileSystem.DeleteFile(NomZip)
                 End If
             End If
 
             ' The archive is written out only when it is disposed at End Using.
             Using archive As ZipArchive = ZipFile.Open(NomZip, Option_Zip)
-                Msg = "Zip fichier " & NomFichier
-                Call AddXmlMsg(Msg)
+                AddXmlMsg("Zip fichier " & NomFichier)
                 archive.CreateEntryFromFile(System.IO.Path.Combine(DossierFichier, NomFichier), NomFichier, CompressionLevel.Fastest)
             End Using
 
@@ -275,8 +259,7 @@ Module ModZip
         Catch ex As Exception
 
             ZipErreur = ex.Message & vbCrLf & "Fichier a zipper=" & System.IO.Path.Combine(DossierFichier, NomFichier) & vbCrLf & "Fichier Zip=" & NomZip
-            Msg = ex.Message
-            Call AddXmlMsg(Msg)
+            AddXmlMsg(ex.Message)
             ZipFiles = False
 
         End Try
