@@ -20,7 +20,7 @@ Module ModIni
         ' the length without the terminating null, so Mid drops the space padding. A missing key
         ' or section gives szDefault. The file name comes first here but last in WriteINIString.
         Dim Result As String, ResultLength As Int32
-        Result = New String(CType(" ", Char), 2048)
+        Result = New String(" "c, 2048)
         ResultLength = GetPrivateProfileString(IniPara, szItem, szDefault, Result, Len(Result), NomIni)
         GetINIString = Mid$(Result, 1, ResultLength)
     End Function
@@ -29,7 +29,7 @@ Module ModIni
         Try
             ' The API reports failure through its return value, which is not checked, so the catch
             ' only sees errors of the call itself.
-            Dim lpReturnedString As Long : lpReturnedString = WritePrivateProfileString(WIniPara, WKeyName, WString, WFileName)
+            WritePrivateProfileString(WIniPara, WKeyName, WString, WFileName)
         Catch ex As Exception
             MajVersion.AddEvent("Erreur WriteINIString " & ex.Message & vbNewLine &
                           "WFileName=" & WFileName & vbNewLine &
@@ -40,10 +40,9 @@ Module ModIni
     End Sub
     Public Sub DeleteINIString(ByVal WIniPara As String, ByVal WKeyName As String, ByVal WFileName As String)
         Try
-            Dim WString As String : WString = Nothing
             ' A Nothing lpString makes the API delete the key; a Nothing WKeyName would remove the
             ' whole section.
-            Dim lpReturnedString As Long : lpReturnedString = WritePrivateProfileString(WIniPara, WKeyName, WString, WFileName)
+            WritePrivateProfileString(WIniPara, WKeyName, Nothing, WFileName)
         Catch ex As Exception
             MajVersion.AddEvent("Erreur WriteINIString " & ex.Message & vbNewLine &
                           "WFileName=" & WFileName & vbNewLine &
