@@ -50,7 +50,7 @@ Module Outils
     Public Function Fenetre(Xml As String, Noeud As String, DirTemp As String) As FrmMajVersion
         XmlDoc = New Xml.XmlDocument()
         XmlDoc.LoadXml(Xml)
-        Xml_Node = XmlDoc.FirstChild
+        XmlRacine = XmlDoc.FirstChild
         SansMessages()
         Dim F As New FrmMajVersion()
         F.Trv1.Nodes.Add("R1", "Log")

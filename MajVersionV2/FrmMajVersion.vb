@@ -57,7 +57,7 @@ Friend Class FrmMajVersion
         Try
             For i = 0 To UBound(tbTexte)
                 If Len(Trim(tbTexte(i))) > 1 Then
-                    List1_AddItem(NewNode, Format(Now, "hh:mm:ss") & " - " & tbTexte(i), IsRouge)
+                    Trv1_AddItem(NewNode, Format(Now, "hh:mm:ss") & " - " & tbTexte(i), IsRouge)
                     MessageLog(tbTexte(i))
                     Stb.Items(2).Text = tbTexte(i)
                 End If
@@ -71,8 +71,8 @@ Friend Class FrmMajVersion
 
     Private Function ChargeNoeux(NomNoeux As String) As Boolean
         Try
-            Xml_Node2 = Xml_Node(NomNoeux)
-            If Xml_Node2.Name = NomNoeux Then
+            XmlProgramme = XmlRacine(NomNoeux)
+            If XmlProgramme.Name = NomNoeux Then
                 Return True
             Else
                 Return False
@@ -87,18 +87,18 @@ Friend Class FrmMajVersion
     Public Sub ChargeParametre()
         On Error GoTo GestionErr
 
-        prmUrl = LectureXmlAttribute(Xml_Node2, "prmUrlV2", "")
-        IniApplication = LectureXmlAttribute(Xml_Node2, "Texte")
-        IniFolder = LectureXmlAttribute(Xml_Node2, "Folder")
-        IniSrvFolder = LectureXmlAttribute(Xml_Node2, "SrvFolderV2", "")
-        ZipLocal = LectureXmlAttribute(Xml_Node2, "ZipLocal", "AUCUN")
+        prmUrl = LectureXmlAttribute(XmlProgramme, "prmUrlV2", "")
+        IniApplication = LectureXmlAttribute(XmlProgramme, "Texte")
+        IniFolder = LectureXmlAttribute(XmlProgramme, "Folder")
+        IniSrvFolder = LectureXmlAttribute(XmlProgramme, "SrvFolderV2", "")
+        ZipLocal = LectureXmlAttribute(XmlProgramme, "ZipLocal", "AUCUN")
 
-        prmSftp = (LectureXmlAttribute(Xml_Node2, "SFtp", "0") = "1")
+        prmSftp = (LectureXmlAttribute(XmlProgramme, "SFtp", "0") = "1")
         CmdLocal.Visible = (ZipLocal <> "AUCUN")
 
-        host = LectureXmlAttribute(Xml_Node2, "host", "")
-        portNumber = Convert.ToInt32(LectureXmlAttribute(Xml_Node2, "port", "0"))
-        sshHostKeyFingerprint = LectureXmlAttribute(Xml_Node2, "sshHostKeyFingerprint", "")
+        host = LectureXmlAttribute(XmlProgramme, "host", "")
+        portNumber = Convert.ToInt32(LectureXmlAttribute(XmlProgramme, "port", "0"))
+        sshHostKeyFingerprint = LectureXmlAttribute(XmlProgramme, "sshHostKeyFingerprint", "")
 
         prmLogin = LectureClef("Clf1", "ftpuser")
         prmMP = LectureClef("Clf2", "PASSWORD_PLACEHOLDER")
@@ -110,7 +110,7 @@ Friend Class FrmMajVersion
             Case "EVALUATION" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\Evaluation\"
             Case "MILAN"
                 TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\Evaluation\"
-                DataIni = LectureXmlAttribute(Xml_Node2, "Data1", "")
+                DataIni = LectureXmlAttribute(XmlProgramme, "Data1", "")
             Case "SENDMAIL" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\sendmail\"
             Case "COMPTAV2" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\comptaV2\"
             Case "MEMBRE" : TestSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\membre\"
@@ -145,7 +145,7 @@ Friend Class FrmMajVersion
         End Select
 
         Dim nomKeyReg As String
-        nomKeyReg = LectureXmlAttribute(Xml_Node2, "RegPgmFile", "")
+        nomKeyReg = LectureXmlAttribute(XmlProgramme, "RegPgmFile", "")
         If nomKeyReg.Length = 0 Then
             nomKeyReg = "ProgramFilesDir (x86)"
         End If
@@ -177,8 +177,8 @@ Friend Class FrmMajVersion
 
         If PrmExec = "MILAN" Then
             If DataIni <> "AUCUN" Then
-                DataParag = LectureXmlAttribute(Xml_Node2, "Data2", "")
-                DataPrm = LectureXmlAttribute(Xml_Node2, "Data3", "")
+                DataParag = LectureXmlAttribute(XmlProgramme, "Data2", "")
+                DataPrm = LectureXmlAttribute(XmlProgramme, "Data3", "")
                 Nom2Ini = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, "Software\Elletia\Evaluation", "CheminIni", "AUCUN")
                 If Nom2Ini <> "AUCUN" Then
                     Nom2Ini = CheminAvecFin(Nom2Ini) & DataIni
@@ -475,7 +475,7 @@ GestionErr:
 
     Private Function LectureClef(ByVal Clef As String, ByVal ValDefaut As String) As String
         Dim VLogin As String
-        VLogin = LectureXmlAttribute(Xml_Node2, Clef, "")
+        VLogin = LectureXmlAttribute(XmlProgramme, Clef, "")
         If VLogin.Length = 0 Then
             Return ValDefaut
         Else
@@ -664,7 +664,7 @@ GestionErr:
     End Function
 
 
-    Private Sub List1_AddItem(ByRef NewNode As Boolean, ByRef Txt As String, IsRouge As Boolean)
+    Private Sub Trv1_AddItem(ByRef NewNode As Boolean, ByRef Txt As String, IsRouge As Boolean)
         Dim Nd As TreeNode
         If NewNode Then
             KeyNode1 = KeyNode1 + 1
@@ -1071,7 +1071,7 @@ GestionErr:
         XmlDoc = New Xml.XmlDocument()
         XmlDoc.XmlResolver = Nothing
         XmlDoc.Load(FileXML)
-        Xml_Node = XmlDoc.FirstChild
+        XmlRacine = XmlDoc.FirstChild
 
         TestVSrvFolder = "D:\Mes Documents\Sites\Dupont\ObvivelElletia\MajVersion\"
         CmdSearch1.Visible = DirExists("D:\Pgm6\ExpoPC")

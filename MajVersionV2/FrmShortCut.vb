@@ -7,7 +7,7 @@ Friend Class FrmShortCut
     ''' The four arrays are parallel to Lst1: item i of the list uses index i in each. Bounds of 10
     ''' give 11 slots, so a twelfth listed program raises an error in the load loop.
     ''' </summary>
-    Dim tTxt1(10) As String, tTxt2(10) As String, tArg(10) As String, tPgmF(10) As String
+    Dim tProgramme(10) As String, tTexte(10) As String, tArg(10) As String, tPgmF(10) As String
     Dim CheminMnuPrive As String, CheminMnuPublic As String, CheminMenu As String
     Dim CheminBureauPrive As String, CheminBureauPublic As String, CheminBureau As String, NomChemin As String
     Dim CheminExpo As String, PgmFiles As String
@@ -201,8 +201,8 @@ L0:
                 NomChemin = PgmFiles & NomChemin
                 If DirExists(NomChemin) Then
                     Lst1.Items.Add(node.Name)
-                    tTxt1(Cpt) = node.Attributes("Programme").InnerText
-                    tTxt2(Cpt) = node.Attributes("Texte").InnerText
+                    tProgramme(Cpt) = node.Attributes("Programme").InnerText
+                    tTexte(Cpt) = node.Attributes("Texte").InnerText
                     tArg(Cpt) = node.Name
                     ' The trailing backslash is needed because BtnCrt_Click appends the Programme
                     ' file name directly. For example, Folder "Foo" gives PgmFiles & "Foo\" &
@@ -248,8 +248,8 @@ L0:
     End Sub
 
     Private Sub Lst1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Lst1.SelectedIndexChanged
-        LblDes_1.Text = tTxt1(Lst1.SelectedIndex)
-        LblDes_2.Text = tTxt2(Lst1.SelectedIndex)
+        LblDes_1.Text = tProgramme(Lst1.SelectedIndex)
+        LblDes_2.Text = tTexte(Lst1.SelectedIndex)
         BtnCrt0.Visible = True
         BtnCrt1.Visible = True
         ' CmdExec starts hidden, so Lancer cannot run ExecApplication before a program is
@@ -263,8 +263,8 @@ L0:
         Dim STag As Short = sender.tag
         On Error GoTo L0
         Dim Desc As String, NomPgm As String
-        Desc = tTxt1(Lst1.SelectedIndex)
-        [lib] = tTxt2(Lst1.SelectedIndex)
+        Desc = tProgramme(Lst1.SelectedIndex)
+        [lib] = tTexte(Lst1.SelectedIndex)
         NomPgm = tPgmF(Lst1.SelectedIndex) & Desc
         ' For the MILAN entry, the installed MajVersionV2.Exe under Program Files is accepted in
         ' place of its own program.
@@ -286,7 +286,7 @@ L0:
         End If
         ' This becomes the shortcut file name. For example, Texte "Foo" gives "Mise a jour Foo par
         ' Internet.lnk", and the node name becomes the shortcut's argument.
-        Desc = "Mise a jour " & tTxt2(Lst1.SelectedIndex) & " par Internet"
+        Desc = "Mise a jour " & tTexte(Lst1.SelectedIndex) & " par Internet"
         arg = tArg(Lst1.SelectedIndex)
         If STag = 0 Then
             dest = CheminBureau

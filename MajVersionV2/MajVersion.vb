@@ -7,8 +7,8 @@ Module MajVersion
     Public Nom2Ini As String
     Public Ini2Para As String
     Public XmlDoc As XmlDocument
-    Public Xml_Node As XmlNode
-    Public Xml_Node2 As XmlNode
+    Public XmlRacine As XmlNode
+    Public XmlProgramme As XmlNode
     Public Reponse As Integer
     Public DirHelp As String
 
