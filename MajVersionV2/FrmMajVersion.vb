@@ -564,7 +564,7 @@ GestionErr:
                         NomIniS = nomStr & "." & ExtStr
                         VerOld = BaseDeRegistre.ReadRegistre(HKEY_CURRENT_USER, ClefReg, NomIniS, "")
                     Else
-                        If FileExists(DirPgm & nomStr.ToString & "." & ExtStr.ToString) Then
+                        If FileExists(DirPgm & nomStr & "." & ExtStr) Then
                             VerOld = My.Computer.FileSystem.GetFileInfo(DirPgm & nomStr & "." & ExtStr).LastWriteTimeUtc
                         Else
                             If FonctionStr = "$TEMP" Then

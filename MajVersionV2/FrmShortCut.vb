@@ -1,6 +1,3 @@
-Imports SftpFileTransfer
-Imports System.Runtime.InteropServices
-
 Friend Class FrmShortCut
     Inherits System.Windows.Forms.Form
     ''' <summary>
@@ -254,7 +251,7 @@ L0:
         BtnCrt1.Visible = True
         ' CmdExec starts hidden, so Lancer cannot run ExecApplication before a program is
         ' selected.
-        CmdExec.visible = True
+        CmdExec.Visible = True
     End Sub
 
     Private Sub BtnCrt_Click(sender As Object, e As EventArgs) Handles BtnCrt1.Click, BtnCrt0.Click

@@ -1,6 +1,5 @@
 Option Strict Off
 Imports System.Xml
-Imports System.Security.Permissions
 Module MajVersion
 
     Public FileXML As String = "D:\Mes Documents\Visual Studio 2012\Projects\MajVersion\MajVersion\bin\MajVersionIni2.XML"

@@ -22,7 +22,7 @@ Friend Class frmDroits
         Dim Etape As String = "1"
         Try
             Dim DirInfo As New DirectoryInfo(Dossier)
-            Dim dirSecurity As New DirectorySecurity()
+            Dim dirSecurity As DirectorySecurity
 
             Etape = "2"
             ' Rules are added to the folder's current ACL, so its existing entries are kept.
@@ -42,17 +42,15 @@ Friend Class frmDroits
     End Sub
 
     Public Sub ProtectionDossier(Dossier As String)
-        Dim User As String = CurrentUser
-
         Dim DirInfo As New DirectoryInfo(Dossier)
-        Dim dirSecurity As New DirectorySecurity()
+        Dim dirSecurity As DirectorySecurity
 
         dirSecurity = DirInfo.GetAccessControl()
 
         ' This removes every Allow rule for this user, whatever its rights, before granting Read
         ' only. Errors are not caught here and go to the caller.
-        dirSecurity.RemoveAccessRuleAll(New FileSystemAccessRule(User, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
-        dirSecurity.AddAccessRule(New FileSystemAccessRule(User, FileSystemRights.Read, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+        dirSecurity.RemoveAccessRuleAll(New FileSystemAccessRule(CurrentUser, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+        dirSecurity.AddAccessRule(New FileSystemAccessRule(CurrentUser, FileSystemRights.Read, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
 
         DirInfo.SetAccessControl(dirSecurity)
     End Sub
@@ -99,7 +97,7 @@ Friend Class frmDroits
     End Sub
 
     Private Sub frmDroits_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        TxtUser.Text = CurrentUser.ToString
+        TxtUser.Text = CurrentUser
         HelpProvider1.HelpNamespace = DirHelp & "MajVersionV2.chm"
     End Sub
 
