@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 13 et 14 : MajVersionV2_2.Exe met en place le MajVersionV2.Exe reçu.</summary>
+''' <summary>MajVersionV2_2.Exe met en place le MajVersionV2.Exe reçu.</summary>
 Public Class AutoMajTests
     <Theory>
     <InlineData("")>

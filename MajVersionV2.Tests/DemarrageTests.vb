@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Job 4 : le noeud livré dans MajVersionIni2.XML se charge.</summary>
+''' <summary>Le noeud livré dans MajVersionIni2.XML se charge.</summary>
 Public Class DemarrageTests
     <Fact>
     Public Sub NoeudLivreChargeDossierServeurEtLogin()

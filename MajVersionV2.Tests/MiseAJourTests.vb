@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.IO.Compression
 
 ''' <summary>
-''' Jobs 5, 6 et 7 : recherche et installation des mises à jour par FTP, par SFTP et depuis un
+''' Recherche et installation des mises à jour par FTP, par SFTP et depuis un
 ''' version.zip local, par le code de FrmMajVersion.
 ''' </summary>
 Public Class MiseAJourTests
@@ -97,7 +97,7 @@ Public Class MiseAJourTests
         Using Reg As New Registre()
             Dim F As FrmMajVersion = PC(Reg, False, "2024-01-01")
             Dim Pgm As String = CStr(Lire(F, "DirApplic")), DirTemp As String = Dossier()
-            ' Job 12 : un autre dossier temporaire, choisi par un clic sur son libellé
+            ' Un autre dossier temporaire, choisi par un clic sur son libellé
             F.LblDir1.Text = DirTemp
             Appel(F, "LblDir_Click", F.LblDir1, EventArgs.Empty)
             Dim Local As String = Dossier(), Telecharge As String = Dossier()

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 2 et 4 (MILAN) : stand-ins WScript.Shell et Kernel32 (stubs/).</summary>
+''' <summary>Raccourci du bureau et dossier Data de MILAN, par les stand-ins WScript.Shell et Kernel32 (stubs/).</summary>
 Public Class RaccourciTests
     <Fact>
     Public Sub BureauEcritLeRaccourciVersMajVersionV2()
