@@ -33,7 +33,7 @@ Module ModZip
     End Sub
 
     Private Sub AddNode(ByRef Fichier As String, ByRef DirDest As String)
-        Dim nodeElem As XmlElement = ZipXmlTrace.CreateElement("ModZip")
+        Dim nodeElem As XmlElement
         Try
             ' An XML document may hold only one root element, so the previous trace is removed
             ' before the new ModZip root is appended.
@@ -163,36 +163,36 @@ Module ModZip
         TabNomFile = Split(ListeFichier, vbTab)
         For Each Ligne In TabNomFile
             If Ligne.Length > 5 Then
-                Dim A As ModFonction.Structure_Nom_Fichier
+                Dim Fichier As ModFonction.Structure_Nom_Fichier
                 If My.Computer.FileSystem.FileExists(Ligne) Then
-                    A = ModFonction.TableauNom(Ligne)
+                    Fichier = ModFonction.TableauNom(Ligne)
                     MessageLog("Zip fichier " & Ligne)
                     Try
                         ' The first file creates the archive and later ones are added to it. If
                         ' zipping in place fails, the file is zipped from a copy in the temp
                         ' folder.
-                        If ZipFiles(A.Dossier, A.NomFile, NomZip, IsCreate) = False Then
+                        If ZipFiles(Fichier.Dossier, Fichier.NomFile, NomZip, IsCreate) = False Then
                             ' The retry uses Update mode, which opens the archive or creates it
                             ' when the failed attempt left none.
                             IsCreate = True
                             Rep = My.Computer.FileSystem.SpecialDirectories.Temp()
                             ' CopyFile without overwrite throws when the target exists, so a copy
                             ' left from an earlier run is removed first.
-                            If My.Computer.FileSystem.FileExists(System.IO.Path.Combine(Rep, A.NomFile)) Then
-                                MessageLog("Supprime copie temporaire " & System.IO.Path.Combine(Rep, A.NomFile))
-                                Kill(System.IO.Path.Combine(Rep, A.NomFile))
+                            If My.Computer.FileSystem.FileExists(System.IO.Path.Combine(Rep, Fichier.NomFile)) Then
+                                MessageLog("Supprime copie temporaire " & System.IO.Path.Combine(Rep, Fichier.NomFile))
+                                Kill(System.IO.Path.Combine(Rep, Fichier.NomFile))
                             End If
 
-                            MessageLog("Copie fichier vers " & System.IO.Path.Combine(Rep, A.NomFile))
+                            MessageLog("Copie fichier vers " & System.IO.Path.Combine(Rep, Fichier.NomFile))
                             Try
-                                My.Computer.FileSystem.CopyFile(System.IO.Path.Combine(A.Dossier, A.NomFile), System.IO.Path.Combine(Rep, A.NomFile))
+                                My.Computer.FileSystem.CopyFile(System.IO.Path.Combine(Fichier.Dossier, Fichier.NomFile), System.IO.Path.Combine(Rep, Fichier.NomFile))
                             Catch ex As Exception
                                 ZipErreur = "Erreur Copie " & ex.Message
                                 ZipListeFichier = False
                                 Exit For
                             End Try
 
-                            If ZipFiles(Rep, A.NomFile, NomZip, IsCreate) = False Then
+                            If ZipFiles(Rep, Fichier.NomFile, NomZip, IsCreate) = False Then
                                 ZipListeFichier = False
                                 Exit For
                             Else
@@ -200,7 +200,7 @@ Module ModZip
                                 ' already in the archive.
                                 Try
                                     MessageLog("Suppression fichier temporaire")
-                                    Kill(System.IO.Path.Combine(Rep, A.NomFile))
+                                    Kill(System.IO.Path.Combine(Rep, Fichier.NomFile))
                                 Catch ex As Exception
                                     MessageLog("Erreur Suppression fichier temporaire " & ex.Message)
                                 End Try
@@ -227,7 +227,7 @@ Module ModZip
         ' The entry gets the bare file name, so folders are not kept, and adding the same name
         ' twice gives two entries rather than a replacement.
         Dim FichierXmlZip As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\"
-        Dim Option_Zip As Integer
+        Dim Option_Zip As ZipArchiveMode
         Try
             If SaveNomZip <> NomZip Then
                 SaveNomZip = NomZip
