@@ -27,9 +27,9 @@ Module BasVersionOS
         InfoVersion.Build2 = Version(3)
 
         If My.Computer.Info.OSPlatform = "Win32NT" Then
-            InfoVersion.PlateForm = "2"
+            InfoVersion.PlateForm = 2
         Else
-            InfoVersion.PlateForm = "1"
+            InfoVersion.PlateForm = 1
         End If
         Return InfoVersion
 

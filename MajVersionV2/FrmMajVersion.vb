@@ -1054,7 +1054,6 @@ GestionErr:
         LstV.View = System.Windows.Forms.View.Details
         LstV.Items.Clear()
 
-        Etape = 5
         Etape = 6
         NameLstModule = DirTemp & "lstmajv2.xml"
         MessageLog("NameLstModule=" & NameLstModule)
